@@ -1,0 +1,9 @@
+namespace CallaNia.SecSystem.SecClasses
+{
+	internal enum ESameLicenseCriterion
+	{
+		eNone,
+		eDitto,
+		eSerialNumber
+	}
+}

@@ -1,0 +1,136 @@
+using System;
+using System.Collections;
+using System.IO;
+using System.Text;
+using System.Runtime.InteropServices;
+using System.Xml;
+using CallaNia.SecSystem.SecClasses;
+using CallaNia.SecSystem.SecInterfaces;
+
+static class Module1
+{
+	[DllImport("shell32.dll", EntryPoint="SHGetSpecialFolderPath", ExactSpelling=false)]
+	public static extern bool SHGetSpecialFolderPath(IntPtr hwndOwner, [Out] StringBuilder lpszPath, int nFolder, bool fCreate);
+
+	internal static XmlNode FindProductTimeoutNode(CXmlDocManipulator xmlDocManip, int productId)
+	{
+		IEnumerator enumerator = default(IEnumerator);
+		XmlNodeList xmlNodeList = null;
+		IDisposable disposable = default(IDisposable);
+		string value = null;
+		if (xmlDocManip == null)
+		{
+			throw new DrarimexSecException("Xml document is not valid.");
+		}
+		xmlNodeList = null;
+		XmlNode result = null;
+		if (xmlDocManip.GetXmlChildNodes(CDrarimexSecUtils.XmlNodePath_ProductTimeoutLimits, ref xmlNodeList) == 0 && xmlNodeList != null)
+		{
+			enumerator = xmlNodeList.GetEnumerator();
+			try
+			{
+				XmlNode xmlNode = default(XmlNode);
+				while (enumerator.MoveNext())
+				{
+					xmlNode = (XmlNode)enumerator.Current;
+					if (xmlDocManip.GetXmlAttributeValue((XmlElement)xmlNode, CDrarimexSecUtils.XmlAttr_ProductId, ref value) == 0)
+					{
+						if (CDrarimexSecUtils.GetInt32FromString(value) == productId)
+						{
+							result = xmlNode;
+						}
+					}
+				}
+			}
+			finally
+			{
+				disposable = (enumerator as IDisposable);
+				if (disposable != null)
+				{
+					disposable.Dispose();
+				}
+			}
+		}
+		return result;
+	}
+
+	internal static XmlElement GetOrAddXmlElement(string nodeName, string nodePath, string parentPath, CXmlDocManipulator xmlDocManip)
+	{
+		XmlElement xmlElement = null;
+		if ((xmlDocManip.GetXmlElement(nodePath, ref xmlElement) != 0 || xmlElement == null) && (xmlDocManip.AddXmlChildNode(parentPath, nodeName, CDrarimexSecUtils.ConfigSchemaNamespace, ref xmlElement) != 0 || xmlElement == null))
+		{
+			throw new DrarimexSecException(string.Format("Failed to add child node {0} to {1}", nodeName, parentPath));
+		}
+		return xmlElement;
+	}
+
+	internal static void SetProductTimeoutLimit(CXmlDocManipulator xmlDocManip, int productId, int timeoutLimitInMinutes)
+	{
+		XmlElement anElm = null;
+		if (xmlDocManip.AddXmlChildNode(CDrarimexSecUtils.XmlNodePath_ProductTimeoutLimits, CDrarimexSecUtils.XmlNodeName_Product, CDrarimexSecUtils.ConfigSchemaNamespace, ref anElm) != 0)
+		{
+			throw new DrarimexSecException(string.Format("Failed to add child node {0} to {1}", CDrarimexSecUtils.XmlNodeName_Product, CDrarimexSecUtils.XmlNodePath_ProductTimeoutLimits));
+		}
+		if (xmlDocManip.SetXmlAttributeValue(anElm, CDrarimexSecUtils.XmlAttr_ProductId, Convert.ToString(productId)) != 0)
+		{
+			throw new DrarimexSecException(string.Format("Failed to set attribute value to {0}", CDrarimexSecUtils.XmlAttr_ProductId));
+		}
+		anElm.InnerText = Convert.ToString(timeoutLimitInMinutes);
+	}
+
+	internal static XmlNode AppendXmlAttributeNode(XmlNode parentNode, string nodeName, string attributeName, string attributeValue, CXmlDocManipulator hXmlDocManip)
+	{
+		XmlElement xmlElement = hXmlDocManip.GetDocument().CreateElement(nodeName, CDrarimexSecUtils.ConfigSchemaNamespace);
+		if (hXmlDocManip.AddXmlAttributeNode(xmlElement, attributeName, attributeValue) != 0)
+		{
+			throw new DrarimexSecException(string.Format("Failed to add child node {0} to {1}", CDrarimexSecUtils.XmlNodePath_BlackListedUser, CDrarimexSecUtils.XmlNodePath_BlackListedUser));
+		}
+		return parentNode.AppendChild(xmlElement);
+	}
+
+	internal static string BuildBackupPath(string originalFilePath)
+	{
+		string text = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData);
+		text = text + CDrarimexSecUtils.BSlash + CDrarimexSecUtils.DefaultLogDir + CDrarimexSecUtils.BSlash;
+		text += Path.GetFileName(originalFilePath);
+		return text + ".bak";
+	}
+
+	internal static void CopyFileText(string source, string destination)
+	{
+		string contents = File.ReadAllText(source);
+		File.WriteAllText(destination, contents);
+	}
+
+	internal static void BackupFile(string filePath)
+	{
+		try
+		{
+			string destination = BuildBackupPath(filePath);
+			CopyFileText(filePath, destination);
+		}
+		catch (Exception ex)
+		{
+			CDrarimexSecErrLogger.Log("Backup", ex.Message, EDrarimexLogLevel.eWarning);
+		}
+	}
+
+	[return: MarshalAs(UnmanagedType.U1)]
+	internal static bool RestoreFromBackup(string filePath)
+	{
+		try
+		{
+			string text = BuildBackupPath(filePath);
+			if (File.Exists(text))
+			{
+				CopyFileText(text, filePath);
+				return true;
+			}
+		}
+		catch (Exception ex)
+		{
+			CDrarimexSecErrLogger.Log("RestoreFromBackup", ex.Message, EDrarimexLogLevel.eWarning);
+		}
+		return false;
+	}
+}

@@ -1,0 +1,31 @@
+using System;
+using System.Globalization;
+using System.Windows;
+using System.Windows.Data;
+
+namespace BRIVORIO.NotificationManager.Converters
+{
+    [ValueConversion(typeof(bool), typeof(Visibility))]
+    public sealed class InverseBoolToVisibilityConverter : IValueConverter
+    {
+        public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
+        {
+            bool val = (value as bool?) == true;
+            if (parameter != null && Boolean.Parse((string)parameter))
+            {
+                val = !val;
+            }
+            return val ? Visibility.Collapsed : Visibility.Visible;
+        }
+
+        public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
+        {
+            bool val = (value is Visibility && (Visibility)value == System.Windows.Visibility.Visible);
+            if (parameter != null && (bool)parameter)
+            {
+                val = !val;
+            }
+            return val;
+        }
+    }
+}
