@@ -1,0 +1,11 @@
+namespace CallaNia.SecSystem.SecInterfaces
+{
+	public enum EDrarimexLogLevel
+	{
+		eNone,
+		eError,
+		eWarning,
+		eInfo,
+		eDebug
+	}
+}

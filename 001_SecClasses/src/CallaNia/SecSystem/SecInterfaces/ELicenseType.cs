@@ -1,0 +1,8 @@
+namespace CallaNia.SecSystem.SecInterfaces
+{
+	public enum ELicenseType
+	{
+		ELICENSE_TYPE_NODELOCKED,
+		ELICENSE_TYPE_FLOATING
+	}
+}

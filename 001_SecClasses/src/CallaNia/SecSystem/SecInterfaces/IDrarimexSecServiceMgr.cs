@@ -1,0 +1,10 @@
+using System.Collections;
+
+namespace CallaNia.SecSystem.SecInterfaces
+{
+	public interface IDrarimexSecServiceMgr
+	{
+		int GetVersionId();
+		IList GetAvailableLicenses(string userId);
+	}
+}

@@ -1,0 +1,8 @@
+namespace CallaNia.SecSystem.SecInterfaces
+{
+	public struct SLicenseConfigData
+	{
+		public int ActivationId;
+		public string Name;
+	}
+}

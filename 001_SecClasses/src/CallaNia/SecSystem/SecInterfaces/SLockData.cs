@@ -1,0 +1,8 @@
+namespace CallaNia.SecSystem.SecInterfaces
+{
+	public struct SLockData
+	{
+		public EDrarimexLockType Type;
+		public string Code;
+	}
+}
