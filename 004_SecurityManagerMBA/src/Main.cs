@@ -59,8 +59,8 @@ namespace SecurityManager.MBA
         private bool _isInstalled;
         private int _finalStatus;
         /// <summary>
-        /// Only ever read here, never assigned, so the branches that test it for non-null in
-        /// OnPlanPackageBegin and OnExecutePackageBegin do not run as the code stands.
+        /// The related product found during detection; OnPlanPackageBegin and
+        /// OnExecutePackageBegin act on it.
         /// </summary>
         private ProductInstallation _installedProduct;
         private readonly StringBuilder _errorMessages = new StringBuilder();
@@ -230,6 +230,7 @@ namespace SecurityManager.MBA
         {
             if (_isInProcess)
             {
+                obj.Cancel = true;
                 _isCancelRequested = true;
             }
             else
@@ -272,8 +273,8 @@ namespace SecurityManager.MBA
 
             if (Quiet)
             {
-                // Quiet runs never set _plannedAction, so OnPlanMsiFeature and OnPlanRelatedBundle
-                // see Unknown and take their default paths.
+                // OnPlanMsiFeature and OnPlanRelatedBundle read the action from _plannedAction.
+                _plannedAction = Command.Action;
                 Engine.Plan(Command.Action);
             }
             else
@@ -706,7 +707,7 @@ namespace SecurityManager.MBA
             base.OnDetectRelatedMsiPackage(args);
             // ProductInstallation is built from the related product code. GetFeatureState throws
             // if the feature or product is unknown, and that is logged and ignored.
-            var installedProduct = new ProductInstallation(args.ProductCode);
+            var installedProduct = _installedProduct = new ProductInstallation(args.ProductCode);
 
             try
             {
