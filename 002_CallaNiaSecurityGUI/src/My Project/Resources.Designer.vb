@@ -2132,6 +2132,15 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Product Timeout Limits.
         '''</summary>
+        Friend ReadOnly Property propertycategory_product_timeout_limits() As String
+            Get
+                Return ResourceManager.GetString("propertycategory_product timeout limits", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string similar to Product Timeout Limits.
+        '''</summary>
         Friend ReadOnly Property propertycategory_producttimeoutlimits() As String
             Get
                 Return ResourceManager.GetString("propertycategory_producttimeoutlimits", resourceCulture)
