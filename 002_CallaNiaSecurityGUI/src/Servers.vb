@@ -236,8 +236,8 @@ Friend Class Servers
             If licCollection.Count = 1 Then
                 'SS-18955, FV-646, 13 March 2009
                 'The list shouldn't have bundle only, otherwise exception would occur.
-                If Licenses(0).OEMId <> eOEMId.CallaNia AndAlso Licenses(0).ProductType <> ProductId.eBundle Then
-                    Parent.SetDefaultLicense(Licenses(0))
+                If licCollection(0).OEMId <> eOEMId.CallaNia AndAlso licCollection(0).ProductType <> ProductId.eBundle Then
+                    Parent.SetDefaultLicense(licCollection(0))
                 End If
             End If
 
