@@ -113,6 +113,7 @@ namespace BRIVORIO.NotificationManager.Licensing.ViewModel
             {
                 _message = value;
                 NotifyPropertyChanged("Message");
+                NotifyPropertyChanged("Icon");
             }
         }
 
@@ -126,6 +127,7 @@ namespace BRIVORIO.NotificationManager.Licensing.ViewModel
             {
                 _hasErrors = value;
                 NotifyPropertyChanged("HasErrors");
+                NotifyPropertyChanged("Icon");
             }
         }
 

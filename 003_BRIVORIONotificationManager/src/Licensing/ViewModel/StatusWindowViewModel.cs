@@ -85,6 +85,7 @@ namespace BRIVORIO.NotificationManager.Licensing.ViewModel
                 Licenses.Add(new LicenseDataViewModel(data));
             }
 
+            NotifyPropertyChanged("UpdateAllVisible");
             Processing = false;
 
             if (userLicensesForUpdate.Count > 0)
@@ -133,6 +134,7 @@ namespace BRIVORIO.NotificationManager.Licensing.ViewModel
                 }
             }
             
+            NotifyPropertyChanged("UpdateAllVisible");
             Processing = false;
         }
 
