@@ -23,10 +23,7 @@ namespace BRIVORIO.NotificationManager.Tests
 
         public StandIn()
         {
-            var probe = new TcpListener(IPAddress.Loopback, 0);
-            probe.Start();
-            Port = ((IPEndPoint)probe.LocalEndpoint).Port;
-            probe.Stop();
+            Port = FreePort();
 
             _process = Process.Start(new ProcessStartInfo(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "VendorWebServices.exe"), Port.ToString())
             {
@@ -49,6 +46,15 @@ namespace BRIVORIO.NotificationManager.Tests
         }
 
         public int Port { get; }
+
+        public static int FreePort()
+        {
+            var probe = new TcpListener(IPAddress.Loopback, 0);
+            probe.Start();
+            int port = ((IPEndPoint)probe.LocalEndpoint).Port;
+            probe.Stop();
+            return port;
+        }
 
         public string Url(string path)
         {
