@@ -4,6 +4,7 @@ set -euo pipefail
 cd "$(dirname "$0")"
 dotnet build CallaNia.slnx -v q -nologo
 export MONO_IOMAP=all TEMP="${TEMP:-/tmp}"
+export TMPDIR="$TEMP"
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 status=0
 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" */*.Tests/bin/Debug/net48/*.Tests.dll -xml "$TEMP/xunit.xml" || status=$?

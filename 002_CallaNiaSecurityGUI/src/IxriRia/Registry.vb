@@ -55,8 +55,9 @@ Namespace IxriRia
                     Dim proc As Diagnostics.Process = Diagnostics.Process.GetCurrentProcess()
 
                     ' If the API call fails, the user sees one error box and the result stays
-                    ' False for the rest of the process.
-                    If Not IsWow64Process(proc.Handle, m_IsWow64) Then
+                    ' False for the rest of the process. Outside Windows there is no WOW64 and no
+                    ' kernel32 to ask, so the result stays False.
+                    If Environment.OSVersion.Platform = PlatformID.Win32NT AndAlso Not IsWow64Process(proc.Handle, m_IsWow64) Then
                         System.Windows.Forms.MessageBox.Show("Failed to Run IsWow64Process API call", System.Windows.Forms.Application.ProductName, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
                         m_IsWow64 = False
                     End If
