@@ -182,7 +182,7 @@ Friend Class Utilities
     ''' </summary>
     Public Shared Function ConnectionAvailable() As Boolean
 
-        Dim objUrl As New System.Uri("http://www.google.com/")
+        Dim objUrl As New System.Uri(My.Settings.ConnectionCheckUrl)
         Dim objWebReq As System.Net.WebRequest
         objWebReq = System.Net.WebRequest.Create(objUrl)
         Dim objResp As System.Net.WebResponse
@@ -247,7 +247,7 @@ Friend Class Utilities
         ' The callback is set process-wide on ServicePointManager. It applies to every later HTTPS
         ' request in the process, not only this one.
         ServicePointManager.ServerCertificateValidationCallback = AddressOf ValidateCertificate
-        Dim req As HttpWebRequest = WebRequest.Create("https://www.callania.com/ew/webclient/v3/webclient.asp ")
+        Dim req As HttpWebRequest = WebRequest.Create(My.Settings.WebClientUrl)
         req.Method = "POST"
         req.ContentType = "Text/XML"
         req.ContentLength = InputXML.Length
@@ -416,7 +416,7 @@ Friend Class Utilities
         ' does not mean the service will answer.
         Dim result As Boolean
         Try
-            Dim he As System.Net.IPHostEntry = System.Net.Dns.GetHostEntry("www.callania.com")
+            Dim he As System.Net.IPHostEntry = System.Net.Dns.GetHostEntry(New System.Uri(My.Settings.WebClientUrl).Host)
             result = True
 
         Catch ex As Exception

@@ -744,6 +744,33 @@ Namespace My.Resources
         End Property
 
         '''<summary>
+        '''  Looks up a localized string similar to The web service could not read the request..
+        '''</summary>
+        Friend ReadOnly Property ERR_1() As String
+            Get
+                Return ResourceManager.GetString("ERR_1", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string similar to No license can be activated for this serial number and customer code..
+        '''</summary>
+        Friend ReadOnly Property ERR_2() As String
+            Get
+                Return ResourceManager.GetString("ERR_2", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string similar to The deactivation code was not accepted..
+        '''</summary>
+        Friend ReadOnly Property ERR_3() As String
+            Get
+                Return ResourceManager.GetString("ERR_3", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
         '''  Looks up a localized string similar to Error adding license file.
         '''</summary>
         Friend ReadOnly Property ErrorAddingLicenseFile() As String
