@@ -1,0 +1,385 @@
+Imports System.ComponentModel
+Imports System.Drawing
+Imports System.IO
+Imports System.Reflection
+Imports System.Threading
+Imports CallaNia.SecSystem.SecClasses
+Imports CallaNia.SecSystem.SecInterfaces
+Imports Drarimex.Engine
+Imports Infragistics.Win.UltraWinTree
+Imports R = CallaNia.SecurityGUI.My.Resources.Resources
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Namespace Manager
+
+    ''' <summary>
+    ''' Answers the modal windows that open while it lives, in turn: a message box gets the next
+    ''' DialogResult, a file dialog the next file name, any other window the next Action (run from
+    ''' the message loop, so the windows it opens are answered too). Message texts are kept. A window
+    ''' with no answer left is closed, so nothing waits for a person.
+    ''' </summary>
+    Friend NotInheritable Class Answers
+        Implements IDisposable
+
+        Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Private WithEvents m_Timer As New System.Windows.Forms.Timer With {.Interval = 50}
+        Private ReadOnly m_Seen As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Private ReadOnly m_Replies As Queue(Of Object)
+        Public ReadOnly Texts As New List(Of String)
+
+        Public Sub New(ByVal ParamArray Replies() As Object)
+            m_Replies = New Queue(Of Object)(Replies)
+            m_Timer.Start()
+        End Sub
+
+        Private Sub m_Timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_Timer.Tick
+            For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                If Not f.Visible OrElse Not f.Modal OrElse Not m_Seen.Add(f) Then Continue For
+                Dim reply As Object = If(m_Replies.Count > 0, m_Replies.Dequeue(), Nothing)
+                Dim text As FieldInfo = f.GetType().GetField("msgbox_text", Hidden)
+                If text IsNot Nothing Then Texts.Add(CStr(text.GetValue(f)).Replace(vbCr, ""))
+                If TypeOf reply Is DialogResult Then
+                    f.DialogResult = CType(reply, DialogResult)
+                ElseIf TypeOf reply Is String Then
+                    Dim dialog As Object = f.GetType().GetField("owner", Hidden).GetValue(f)
+                    CType(GetType(FileDialog).GetField("fileNameComboBox", Hidden).GetValue(dialog), Control).Text = CStr(reply)
+                    CType(GetType(FileDialog).GetField("openSaveButton", Hidden).GetValue(dialog), Button).PerformClick()
+                ElseIf TypeOf reply Is Action(Of Form) Then
+                    f.BeginInvoke(reply, f)
+                Else
+                    f.Close()
+                End If
+            Next
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            m_Timer.Dispose()
+        End Sub
+    End Class
+
+    ''' <summary>The licence manager as a user opens it, and the config files it keeps.</summary>
+    Friend Module Ui
+
+        Friend Sub Wait(ByVal Condition As Func(Of Boolean))
+            Dim until As Date = Date.Now.AddSeconds(20)
+            Do Until Condition() OrElse Date.Now > until
+                Application.DoEvents()
+                Thread.Sleep(10)
+            Loop
+            Assert.True(Condition())
+        End Sub
+
+        Friend Sub WaitLoaded(ByVal Frm As frmLicenseManager)
+            Wait(Function() Frm.UltraTree1.Nodes.Count > 0 AndAlso Frm.UltraTree1.Enabled)
+        End Sub
+
+        Friend Function Open(ByVal IsClient As Boolean) As frmLicenseManager
+            Open = New frmLicenseManager(-1, -1, IsClient, False, Date.Now)
+            Open.Show()
+            WaitLoaded(Open)
+        End Function
+
+        Friend Sub Shut(ByVal Frm As frmLicenseManager)
+            WaitLoaded(Frm)
+            Frm.Close()
+            Frm.Dispose()
+        End Sub
+
+        Friend Function ConfigOf(ByVal Frm As frmLicenseManager) As Configuration
+            Return CType(Frm.UltraTree1.Nodes(0).Tag, Configuration)
+        End Function
+
+        Friend Function NodeOf(ByVal Frm As frmLicenseManager, ByVal Found As Func(Of Object, Boolean)) As UltraTreeNode
+            Return TreeUtilities.AllNodes(Frm.UltraTree1).FirstOrDefault(Function(n) Found(n.Tag))
+        End Function
+
+        ''' <summary>The config file as saved, read by a new security system.</summary>
+        Friend Function Saved(ByVal IsServer As Boolean) As IDrarimexSecConfigMgr
+            Dim sys As New CDrarimexSecSystem
+            sys.Init(1033, IsServer)
+            Return sys.GetConfigManager()
+        End Function
+
+        Friend Function ServerNames(ByVal Cfg As IDrarimexSecConfigMgr) As String()
+            Return Cfg.GetServersConfig().Cast(Of SServerConfigData)().Select(Function(s) s.Name).ToArray()
+        End Function
+
+        Friend Sub DropServers(ByVal IsServer As Boolean, ByVal ParamArray Names() As String)
+            Dim cfg As IDrarimexSecConfigMgr = Saved(IsServer)
+            For Each name As String In Names
+                cfg.RemoveServerConfig(New SServerConfigData With {.Name = name})
+            Next
+            cfg.Save()
+        End Sub
+
+        Friend Sub Raise(ByVal Target As Object, ByVal OnEvent As String, ByVal e As EventArgs)
+            Target.GetType().GetMethod(OnEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Target, {e})
+        End Sub
+
+        ''' <summary>Clicks a tile of the add wizard's first page, then Next.</summary>
+        Friend Function Choose(ByVal Tile As Func(Of Wiz_ChooseOption, SelectionControl)) As Action(Of Form)
+            Return Sub(f)
+                       Dim wiz As AddWizard = CType(f, AddWizard)
+                       Raise(Tile(CType(wiz.Panel1.Controls(0), Wiz_ChooseOption)), "OnClick", EventArgs.Empty)
+                       wiz.ButtonNext.PerformClick()
+                   End Sub
+        End Function
+
+    End Module
+
+    Public Class ManagerJobTests
+
+        <Fact>
+        Public Sub ClientManagerShowsConfigurationAndLocalAndTheRefreshFeedback()
+            Dim frm As frmLicenseManager = Open(True)
+            Try
+                Dim root As UltraTreeNode = frm.UltraTree1.Nodes(0)
+                Assert.Equal(R.Configuration, root.Text)
+                Assert.Equal(R.Local, root.Nodes(0).Text)
+                Assert.Equal(Server.eServerType.Local, CType(root.Nodes(0).Tag, Server).ServerType)
+                Assert.Contains(R.BeginRefresh, frm.TextBoxOutput.Text)
+                Assert.Contains(R.RefreshComplete, frm.TextBoxOutput.Text)
+            Finally
+                Shut(frm)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub ServerManagerStartsAndStopsTheServiceFromToolbarAndContextMenu()
+            Dim cfg As IDrarimexSecConfigMgr = Saved(True)
+            cfg.AddServerConfig(New SServerConfigData With {.Name = "localhost", .Address = "localhost", .Port = cfg.ServerPort})
+            cfg.Save()
+            LicensingEngine.StopService()
+            Dim frm As frmLicenseManager = Open(False)
+            Dim host As Func(Of UltraTreeNode) = Function() NodeOf(frm, Function(t) TypeOf t Is ServerLocalHost)
+            Try
+                For Each item As (Click As ToolStripItem, Running As Boolean) In New(ToolStripItem, Boolean)() {(frm.TB_StartServer, True), (frm.CM_StopService, False), (frm.CM_StartService, True), (frm.TB_StopServer, False)}
+                    Assert.Equal("localhost (" & If(item.Running, R.STOPPED, R.STARTED) & ")", host().Text)
+                    host().Selected = True
+                    item.Click.PerformClick()
+                    WaitLoaded(frm)
+                    Assert.Equal(item.Running, LicensingEngine.ServiceRunning)
+                Next
+                Assert.Equal("localhost (" & R.STOPPED & ")", host().Text)
+            Finally
+                Shut(frm)
+                LicensingEngine.StopService()
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub ConfigurationFoldersAndLogLevelChangeInTheGridAndPersistAMissingFolderIsRefused()
+            Dim frm As frmLicenseManager = Open(True)
+            Dim cfg As Configuration = ConfigOf(frm)
+            Dim before As (Licences As String, Log As String, Level As EDrarimexLogLevel) = (cfg.oSecConfigMgr.LicenseDirPath, cfg.LogFolder, cfg.LogLevel)
+            Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "lm-licences")).FullName
+            Try
+                Assert.Same(cfg, frm.PropertyGrid1.SelectedObject)
+                Dim props As PropertyDescriptorCollection = TypeDescriptor.GetProperties(cfg)
+                props("LicenseFolder").SetValue(cfg, dir)
+                props("LogLevel").SetValue(cfg, EDrarimexLogLevel.eDebug)
+                Using answers As New Answers(DialogResult.OK)
+                    props("LogFolder").SetValue(cfg, Path.Combine(dir, "missing"))
+                    Assert.Equal({New DirectoryNotFoundException().Message}, answers.Texts)
+                End Using
+                Dim stored As IDrarimexSecConfigMgr = Saved(False)
+                Assert.Equal((dir, before.Log, EDrarimexLogLevel.eDebug), (stored.LicenseDirPath, stored.LogDirPath, stored.LogLevel))
+            Finally
+                cfg.oSecConfigMgr.LicenseDirPath = before.Licences
+                cfg.LogLevel = before.Level
+                Shut(frm)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub ServerConnectionIsAddedByTheWizardEditedInTheGridAndDeleted()
+            Dim frm As frmLicenseManager = Open(True)
+            Dim blankRefused As Boolean
+            Try
+                Dim wizard As Action(Of Form) =
+                    Sub(f)
+                        Choose(Function(p) p.SC_AddServer)(f)
+                        Dim wiz As AddWizard = CType(f, AddWizard)
+                        Dim page As Wiz_AddServer = CType(wiz.Panel1.Controls(0), Wiz_AddServer)
+                        page.TextBoxServer.Text = "lichost.test"
+                        page.TextBoxName.Text = "Office"
+                        page.TextBoxPort.Text = "abc"
+                        Wait(Function() wiz.ButtonNext.Enabled)
+                        wiz.ButtonNext.PerformClick()
+                        page.TextBoxServer.Text = ""
+                        page.TextBoxPort.Text = "7001"
+                        blankRefused = Not page.CanPerformNextStep()
+                        page.TextBoxServer.Text = "lichost.test"
+                        Wait(Function() wiz.ButtonNext.Enabled)
+                        wiz.ButtonNext.PerformClick()
+                    End Sub
+                Using answers As New Answers(wizard, DialogResult.OK, DialogResult.OK)
+                    frm.TB_AddWizard.PerformClick()
+                    Assert.Equal({R.InvalidPortNumber, R.ServerCannotBeBlank}, answers.Texts)
+                    Assert.True(blankRefused)
+                End Using
+                WaitLoaded(frm)
+                Dim node As UltraTreeNode = NodeOf(frm, Function(t) TypeOf t Is ServerServer)
+                Assert.Equal("Office", node.Text)
+                Dim added As SServerConfigData = Saved(False).GetServersConfig().Cast(Of SServerConfigData)().Single(Function(s) s.Name = "Office")
+                Assert.Equal(("lichost.test", 7001, False), (added.Address, added.Port, added.Inactive))
+
+                Dim srv As Server = CType(node.Tag, Server)
+                Dim props As PropertyDescriptorCollection = TypeDescriptor.GetProperties(srv)
+                Using answers As New Answers(DialogResult.OK)
+                    props("Active").SetValue(srv, False)
+                    props("Port").SetValue(srv, 7002)
+                    props("Name").SetValue(srv, "Office2")
+                    Assert.Equal({R.YouMustRestartServerForPortChangeToTakeAffect}, answers.Texts)
+                End Using
+                Dim edited As SServerConfigData = Saved(False).GetServersConfig().Cast(Of SServerConfigData)().Single(Function(s) s.Address = "lichost.test")
+                Assert.Equal(("Office2", 7002, True), (edited.Name, edited.Port, edited.Inactive))
+
+                node.Selected = True
+                Using answers As New Answers(DialogResult.Yes)
+                    frm.CM_Delete.PerformClick()
+                    Assert.Equal({R.DeleteServer & " Office2, " & R.AreYouSure}, answers.Texts)
+                End Using
+                WaitLoaded(frm)
+                Assert.Null(NodeOf(frm, Function(t) TypeOf t Is ServerServer))
+                Assert.DoesNotContain("Office2", ServerNames(Saved(False)))
+            Finally
+                Shut(frm)
+                DropServers(False, "Office", "Office2")
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub LicenceFileFromTheWizardOrDroppedReachesTheEngineWhichRefusesIt()
+            Dim file As String = Path.Combine(Path.GetTempPath(), "lm-job.dptlic")
+            IO.File.WriteAllText(file, "licence")
+            Dim frm As frmLicenseManager = Open(True)
+            Try
+                Dim nodes As Integer = TreeUtilities.AllNodes(frm.UltraTree1).Count
+                Dim refusal As String = R.ErrorAddingLicenseFile & vbLf & vbLf & file & vbLf & vbLf & "The licence file could not be verified: lm-job.dptlic"
+                Using answers As New Answers(Choose(Function(p) p.SC_AddLicenseFile), file, DialogResult.OK)
+                    frm.TB_AddWizard.PerformClick()
+                    Assert.Equal({refusal}, answers.Texts)
+                End Using
+                Using answers As New Answers(DialogResult.OK)
+                    Dim drag As New DragEventArgs(New DataObject(DataFormats.FileDrop, {file, Path.ChangeExtension(file, ".txt")}), 0, 0, 0, DragDropEffects.All, DragDropEffects.None)
+                    Raise(frm, "OnDragEnter", drag)
+                    Raise(frm, "OnDragOver", drag)
+                    Assert.Equal(DragDropEffects.Copy, drag.Effect)
+                    Raise(frm, "OnDragDrop", drag)
+                    Assert.Equal({refusal}, answers.Texts)
+                End Using
+                Assert.Equal(nodes, TreeUtilities.AllNodes(frm.UltraTree1).Count)
+                Assert.Contains(R.ErrorAddingLicenseFile & " " & file, frm.TextBoxOutput.Text)
+            Finally
+                Shut(frm)
+                IO.File.Delete(file)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub LockingDevicesViewListsThisMachinesLockingDataAndCopiesTheSelectedCode()
+            Dim frm As frmLicenseManager = Open(True)
+            Dim listed As String() = Nothing
+            Try
+                Dim view As Action(Of Form) =
+                    Sub(f)
+                        Dim dlg As ViewLockingDevices = CType(f, ViewLockingDevices)
+                        listed = dlg.Wiz_SelectLockingDevice1.TreeView1.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray()
+                        dlg.Wiz_SelectLockingDevice1.TSB_Copy.PerformClick()
+                        dlg.ButtonNext.PerformClick()
+                    End Sub
+                Using answers As New Answers(view)
+                    frm.MNU_LockingDevices.PerformClick()
+                End Using
+                Dim devices As IList(Of LockDevice) = LicensingEngine.GetLockDevices()
+                Assert.Equal(devices.Select(Function(d) Utilities.GetLockTypeDescription(d.Type) & " - " & d.Code), listed)
+                Assert.Equal(devices(0).Code, Clipboard.GetText())
+            Finally
+                Shut(frm)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub LicenceRequestWithoutALicenceAsksToActivateOneAndReturnsFalseOnNo()
+            Dim request As New CDrarimexSecLicenseRequest With {.OemId = 61, .ProductType = 1}
+            Dim closeWhenLoaded As Action(Of Form) = Sub(f)
+                                                         WaitLoaded(CType(f, frmLicenseManager))
+                                                         f.Close()
+                                                     End Sub
+            Using answers As New Answers(closeWhenLoaded, DialogResult.No)
+                Assert.False(New GUI().GetLicenseRequestData(1033, request, Date.Today.ToOADate()))
+                Assert.Equal({R.NoValidLicensesAvailable & vbLf & vbLf & R.WouldYouLikeToActivateANewLicense}, answers.Texts)
+            End Using
+            Assert.Equal(-1, request.ActivationId)
+        End Sub
+
+        <Fact>
+        Public Sub AboutBoxAndTrustedStorageRepairOpenAndHostCallsTakeTheirOwnErrorPaths()
+            Dim frm As frmLicenseManager = Open(True)
+            Dim cfg As Configuration = ConfigOf(frm)
+            Dim before As String = cfg.oSecConfigMgr.LicenseDirPath
+            Dim repair As String = Path.Combine(Path.GetTempPath(), "lm-job.tspwd")
+            IO.File.WriteAllText(repair, "repair")
+            Try
+                Dim about As AboutBox1 = Nothing
+                Using answers As New Answers(New Action(Of Form)(Sub(f)
+                                                                      about = CType(f, AboutBox1)
+                                                                      about.ButtonOK.PerformClick()
+                                                                  End Sub))
+                    frm.MNU_HelpAbout.PerformClick()
+                End Using
+                Assert.Equal((R.AppNameClient, R.AboutWarning), (about.LabelProductName.Text, about.TextBoxDescription.Text))
+
+                ' Ctrl or Shift with About takes this call.
+                Using answers As New Answers(repair, DialogResult.OK)
+                    Assert.False(frmTrustedStorageError.ActivateRepairFile(cfg.oSecLicenseMgr))
+                    Assert.Equal({R.Errorrepairingtrustedstorage & vbLf & vbLf & "The licensing engine refused the repair of trusted storage with lm-job.tspwd."}, answers.Texts)
+                End Using
+
+                Dim missing As String = Path.Combine(Path.GetTempPath(), "lm-missing")
+                Using answers As New Answers(DialogResult.OK)
+                    frm.MNU_HelpContents.PerformClick()
+                    frm.MNU_LogFile.PerformClick()
+                    cfg.oSecConfigMgr.LicenseDirPath = missing
+                    frm.MNU_LicenseFolder.PerformClick()
+                    Assert.Equal({R.InvalidLicenseFolderPath & vbLf & vbLf & missing}, answers.Texts)
+                End Using
+            Finally
+                cfg.oSecConfigMgr.LicenseDirPath = before
+                Shut(frm)
+                IO.File.Delete(repair)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub WindowLayoutOutputWindowAndToolbarChoicesPersistBetweenOpenings()
+            Dim before As New UserAppSettings
+            Try
+                Dim frm As frmLicenseManager = Open(True)
+                frm.Bounds = New Rectangle(40, 50, 700, 560)
+                frm.UltraTree1.Width = 210
+                frm.OutputWindowToolStripMenuItem.Checked = Not before.OutputWindow
+                frm.ToolbarToolStripMenuItem.Checked = False
+                Shut(frm)
+                Dim stored As New UserAppSettings
+                Assert.Equal({40, 50, 700, 560, 210}, {stored.LicenseManagerLeft, stored.LicenseManagerTop, stored.LicenseManagerWidth, stored.LicenseManagerHeight, stored.TreeWidth})
+                Assert.Equal({Not before.OutputWindow, False}, {stored.OutputWindow, stored.Toolbar})
+
+                frm = Open(True)
+                Try
+                    Assert.Equal(New Rectangle(40, 50, 700, 560), frm.Bounds)
+                    Assert.Equal(210, frm.UltraTree1.Width)
+                    Assert.Equal({Not before.OutputWindow, False}, {frm.PanelOutput.Visible, frm.ToolStrip1.Visible})
+                Finally
+                    Shut(frm)
+                End Try
+            Finally
+                before.Save()
+            End Try
+        End Sub
+
+    End Class
+
+End Namespace
