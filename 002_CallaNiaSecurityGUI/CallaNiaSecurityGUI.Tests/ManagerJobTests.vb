@@ -196,12 +196,15 @@ Namespace Manager
         Public Sub ServerConnectionIsAddedByTheWizardEditedInTheGridAndDeleted()
             Dim frm As frmLicenseManager = Open(True)
             Dim blankRefused As Boolean
+            Dim browsed As String() = Nothing
             Try
                 Dim wizard As Action(Of Form) =
                     Sub(f)
                         Choose(Function(p) p.SC_AddServer)(f)
                         Dim wiz As AddWizard = CType(f, AddWizard)
                         Dim page As Wiz_AddServer = CType(wiz.Panel1.Controls(0), Wiz_AddServer)
+                        page.CheckBox1.Checked = True
+                        browsed = page.TreeView1.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text & n.Nodes.Count).ToArray()
                         page.TextBoxServer.Text = "lichost.test"
                         page.TextBoxName.Text = "Office"
                         page.TextBoxPort.Text = "abc"
@@ -218,6 +221,7 @@ Namespace Manager
                     frm.TB_AddWizard.PerformClick()
                     Assert.Equal({R.InvalidPortNumber, R.ServerCannotBeBlank}, answers.Texts)
                     Assert.True(blankRefused)
+                    Assert.Equal({Environment.UserDomainName & "0"}, browsed)
                 End Using
                 WaitLoaded(frm)
                 Dim node As UltraTreeNode = NodeOf(frm, Function(t) TypeOf t Is ServerServer)
