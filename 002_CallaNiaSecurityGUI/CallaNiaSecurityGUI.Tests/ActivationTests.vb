@@ -68,7 +68,7 @@ Namespace Licensing
         Private Shared Function OpenWizard(ByVal WizOption As Wiz_ChooseOption.eWizOption, ByVal Settings As UserAppSettings) As AddWizard
             Dim wiz As New AddWizard
             wiz.SelectedWizOption = WizOption
-            wiz.Initialize(LicenceUi.ClientConfiguration(), Settings)
+            wiz.Initialize(ClientConfiguration(), Settings)
             wiz.Show()
             Return wiz
         End Function
@@ -76,7 +76,7 @@ Namespace Licensing
         <Fact>
         Public Sub OnlineActivationIsRefusedWithTheCodesTextAndSavesTheEntries()
             Dim settings As New UserAppSettings With {.SerialNumber = "SN-SAVED", .CustomerCode = "CC-SAVED"}
-            Using wiz As AddWizard = OpenWizard(Wiz_ChooseOption.eWizOption.ConnectToInternet, settings), answers As New ModalAnswers
+            Using wiz As AddWizard = OpenWizard(Wiz_ChooseOption.eWizOption.ConnectToInternet, settings), answers As New Answers(DialogResult.OK)
                 wiz.ButtonNext.PerformClick()
                 Dim page As Wiz_EnterSNCustomerCode = Assert.IsType(Of Wiz_EnterSNCustomerCode)(wiz.Panel1.Controls(0))
                 Assert.Equal({"SN-SAVED", "CC-SAVED"}, {page.ComboBoxSN.Text, page.ComboBoxCustomerCode.Text})
@@ -95,7 +95,7 @@ Namespace Licensing
 
         <Fact>
         Public Sub ActivationInstructionsListThisMachinesLockingDevicesForPrintAndCopy()
-            Using wiz As AddWizard = OpenWizard(Wiz_ChooseOption.eWizOption.ActivateInstructions, New UserAppSettings), answers As New ModalAnswers With {.Answer = DialogResult.Cancel}
+            Using wiz As AddWizard = OpenWizard(Wiz_ChooseOption.eWizOption.ActivateInstructions, New UserAppSettings), answers As New Answers(DialogResult.Cancel)
                 wiz.ButtonNext.PerformClick()
                 Dim page As Wiz_ActivationInstructions = Assert.IsType(Of Wiz_ActivationInstructions)(wiz.Panel1.Controls(0))
                 Assert.StartsWith(R.ActivationInstructions, page.TextBox1.Text)
@@ -115,7 +115,7 @@ Namespace Licensing
         <Fact>
         Public Sub WithoutTheWebServiceTheConnectionErrorKeepsTheWizardOnItsFirstPage()
             VendorStandIn.PointSettingsAt(VendorStandIn.FreePort())
-            Using wiz As AddWizard = OpenWizard(Wiz_ChooseOption.eWizOption.ConnectToInternet, New UserAppSettings), answers As New ModalAnswers
+            Using wiz As AddWizard = OpenWizard(Wiz_ChooseOption.eWizOption.ConnectToInternet, New UserAppSettings), answers As New Answers(DialogResult.OK)
                 wiz.ButtonNext.PerformClick()
                 Assert.Equal(R.ConnectionError, Assert.Single(answers.Texts))
                 Assert.IsType(Of Wiz_ChooseOption)(wiz.Panel1.Controls(0))
@@ -124,7 +124,7 @@ Namespace Licensing
 
         <Fact>
         Public Sub WebActivationChecksItsInputsBeforeSending()
-            Dim web As New WebActivation(LicenceUi.ClientConfiguration()) With {.LockCode = "L", .SerialNumber = "S", .CustomerCode = "C", .LockType = 4, .DeActivationCode = "D"}
+            Dim web As New WebActivation(ClientConfiguration()) With {.LockCode = "L", .SerialNumber = "S", .CustomerCode = "C", .LockType = 4, .DeActivationCode = "D"}
             Dim expected As New Dictionary(Of String, String) From {
                 {"LockCode", R.InvalidLockCode}, {"SerialNumber", R.InvalidSerialNumber},
                 {"CustomerCode", R.InvalidCustomerCode}, {"DeActivationCode", R.InvalidDeactivationCode}}
@@ -146,7 +146,7 @@ Namespace Licensing
 
         <Fact>
         Public Sub ErrorCodesAreLookedUpAsResourcesWithTheUnknownErrorTextAsFallBack()
-            Dim web As New WebActivation(LicenceUi.ClientConfiguration()) With {.LockCode = "L", .SerialNumber = "S", .CustomerCode = "C", .LockType = 4, .DeActivationCode = "D"}
+            Dim web As New WebActivation(ClientConfiguration()) With {.LockCode = "L", .SerialNumber = "S", .CustomerCode = "C", .LockType = 4, .DeActivationCode = "D"}
             Assert.Equal(R.ERR_3, Assert.ThrowsAny(Of Exception)(Sub() web.DeActivateLicense()).Message)
             Assert.Equal("ERR_3", web.ErrorCode)
             Assert.True(web.HasError)

@@ -1,8 +1,6 @@
 Imports System.ComponentModel
 Imports System.Drawing
 Imports System.IO
-Imports System.Reflection
-Imports System.Threading
 Imports CallaNia.SecSystem.SecClasses
 Imports CallaNia.SecSystem.SecInterfaces
 Imports Drarimex.Engine
@@ -12,121 +10,6 @@ Imports R = CallaNia.SecurityGUI.My.Resources.Resources
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Namespace Manager
-
-    ''' <summary>
-    ''' Answers the modal windows that open while it lives, in turn: a message box gets the next
-    ''' DialogResult, a file dialog the next file name, any other window the next Action (run from
-    ''' the message loop, so the windows it opens are answered too). Message texts are kept. A window
-    ''' with no answer left is closed, so nothing waits for a person.
-    ''' </summary>
-    Friend NotInheritable Class Answers
-        Implements IDisposable
-
-        Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-        Private WithEvents m_Timer As New System.Windows.Forms.Timer With {.Interval = 50}
-        Private ReadOnly m_Seen As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
-        Private ReadOnly m_Replies As Queue(Of Object)
-        Public ReadOnly Texts As New List(Of String)
-
-        Public Sub New(ByVal ParamArray Replies() As Object)
-            m_Replies = New Queue(Of Object)(Replies)
-            m_Timer.Start()
-        End Sub
-
-        Private Sub m_Timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_Timer.Tick
-            For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                If Not f.Visible OrElse Not f.Modal OrElse Not m_Seen.Add(f) Then Continue For
-                Dim reply As Object = If(m_Replies.Count > 0, m_Replies.Dequeue(), Nothing)
-                Dim text As FieldInfo = f.GetType().GetField("msgbox_text", Hidden)
-                If text IsNot Nothing Then Texts.Add(CStr(text.GetValue(f)).Replace(vbCr, ""))
-                If TypeOf reply Is DialogResult Then
-                    f.DialogResult = CType(reply, DialogResult)
-                ElseIf TypeOf reply Is String Then
-                    Dim dialog As Object = f.GetType().GetField("owner", Hidden).GetValue(f)
-                    CType(GetType(FileDialog).GetField("fileNameComboBox", Hidden).GetValue(dialog), Control).Text = CStr(reply)
-                    CType(GetType(FileDialog).GetField("openSaveButton", Hidden).GetValue(dialog), Button).PerformClick()
-                ElseIf TypeOf reply Is Action(Of Form) Then
-                    f.BeginInvoke(reply, f)
-                Else
-                    f.Close()
-                End If
-            Next
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            m_Timer.Dispose()
-        End Sub
-    End Class
-
-    ''' <summary>The licence manager as a user opens it, and the config files it keeps.</summary>
-    Friend Module Ui
-
-        Friend Sub Wait(ByVal Condition As Func(Of Boolean))
-            Dim until As Date = Date.Now.AddSeconds(20)
-            Do Until Condition() OrElse Date.Now > until
-                Application.DoEvents()
-                Thread.Sleep(10)
-            Loop
-            Assert.True(Condition())
-        End Sub
-
-        Friend Sub WaitLoaded(ByVal Frm As frmLicenseManager)
-            Wait(Function() Frm.UltraTree1.Nodes.Count > 0 AndAlso Frm.UltraTree1.Enabled)
-        End Sub
-
-        Friend Function Open(ByVal IsClient As Boolean) As frmLicenseManager
-            Open = New frmLicenseManager(-1, -1, IsClient, False, Date.Now)
-            Open.Show()
-            WaitLoaded(Open)
-        End Function
-
-        Friend Sub Shut(ByVal Frm As frmLicenseManager)
-            WaitLoaded(Frm)
-            Frm.Close()
-            Frm.Dispose()
-        End Sub
-
-        Friend Function ConfigOf(ByVal Frm As frmLicenseManager) As Configuration
-            Return CType(Frm.UltraTree1.Nodes(0).Tag, Configuration)
-        End Function
-
-        Friend Function NodeOf(ByVal Frm As frmLicenseManager, ByVal Found As Func(Of Object, Boolean)) As UltraTreeNode
-            Return TreeUtilities.AllNodes(Frm.UltraTree1).FirstOrDefault(Function(n) Found(n.Tag))
-        End Function
-
-        ''' <summary>The config file as saved, read by a new security system.</summary>
-        Friend Function Saved(ByVal IsServer As Boolean) As IDrarimexSecConfigMgr
-            Dim sys As New CDrarimexSecSystem
-            sys.Init(1033, IsServer)
-            Return sys.GetConfigManager()
-        End Function
-
-        Friend Function ServerNames(ByVal Cfg As IDrarimexSecConfigMgr) As String()
-            Return Cfg.GetServersConfig().Cast(Of SServerConfigData)().Select(Function(s) s.Name).ToArray()
-        End Function
-
-        Friend Sub DropServers(ByVal IsServer As Boolean, ByVal ParamArray Names() As String)
-            Dim cfg As IDrarimexSecConfigMgr = Saved(IsServer)
-            For Each name As String In Names
-                cfg.RemoveServerConfig(New SServerConfigData With {.Name = name})
-            Next
-            cfg.Save()
-        End Sub
-
-        Friend Sub Raise(ByVal Target As Object, ByVal OnEvent As String, ByVal e As EventArgs)
-            Target.GetType().GetMethod(OnEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Target, {e})
-        End Sub
-
-        ''' <summary>Clicks a tile of the add wizard's first page, then Next.</summary>
-        Friend Function Choose(ByVal Tile As Func(Of Wiz_ChooseOption, SelectionControl)) As Action(Of Form)
-            Return Sub(f)
-                       Dim wiz As AddWizard = CType(f, AddWizard)
-                       Raise(Tile(CType(wiz.Panel1.Controls(0), Wiz_ChooseOption)), "OnClick", EventArgs.Empty)
-                       wiz.ButtonNext.PerformClick()
-                   End Sub
-        End Function
-
-    End Module
 
     Public Class ManagerJobTests
 
@@ -308,11 +191,7 @@ Namespace Manager
         <Fact>
         Public Sub LicenceRequestWithoutALicenceAsksToActivateOneAndReturnsFalseOnNo()
             Dim request As New CDrarimexSecLicenseRequest With {.OemId = 61, .ProductType = 1}
-            Dim closeWhenLoaded As Action(Of Form) = Sub(f)
-                                                         WaitLoaded(CType(f, frmLicenseManager))
-                                                         f.Close()
-                                                     End Sub
-            Using answers As New Answers(closeWhenLoaded, DialogResult.No)
+            Using answers As New Answers(CloseWhenLoaded(), DialogResult.No)
                 Assert.False(New GUI().GetLicenseRequestData(1033, request, Date.Today.ToOADate()))
                 Assert.Equal({R.NoValidLicensesAvailable & vbLf & vbLf & R.WouldYouLikeToActivateANewLicense}, answers.Texts)
             End Using
