@@ -123,7 +123,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Reading local licenses.
+        '''  Looks up a localized string similar to Asking the licensing engine for local licenses.
         '''</summary>
         Friend ReadOnly Property AttemptingToGetLocalLicenses() As String
             Get
