@@ -115,7 +115,8 @@ Namespace Licensing
         <Fact>
         Public Sub WithoutTheWebServiceTheConnectionErrorKeepsTheWizardOnItsFirstPage()
             VendorStandIn.PointSettingsAt(VendorStandIn.FreePort())
-            Using wiz As AddWizard = OpenWizard(Wiz_ChooseOption.eWizOption.ConnectToInternet, New UserAppSettings), answers As New Answers(DialogResult.OK)
+            Using wiz As AddWizard = OpenWizard(Wiz_ChooseOption.eWizOption.None, New UserAppSettings), answers As New Answers(DialogResult.OK)
+                Raise(CType(wiz.Panel1.Controls(0), Wiz_ChooseOption).SC_ConnectToInternet, "OnClick", EventArgs.Empty)
                 wiz.ButtonNext.PerformClick()
                 Assert.Equal(R.ConnectionError, Assert.Single(answers.Texts))
                 Assert.IsType(Of Wiz_ChooseOption)(wiz.Panel1.Controls(0))
