@@ -211,13 +211,12 @@ namespace CallaNia.SecSystem.SecClasses
 
 		public override bool HasProductTimeoutLimit(int productId)
 		{
-			GetSection(CDrarimexSecUtils.XmlNodeName_ProductTimeoutLimits);
 			return Module1.FindProductTimeoutNode(m_Xml, productId) != null;
 		}
 
 		public override int GetProductTimeoutLimitInMinutes(int productId)
 		{
-			XmlNode node = HasProductTimeoutLimit(productId) ? Module1.FindProductTimeoutNode(m_Xml, productId) : null;
+			XmlNode node = Module1.FindProductTimeoutNode(m_Xml, productId);
 			if (node == null)
 			{
 				throw new DrarimexSecException("No timeout limit is set for product " + productId);
