@@ -59,9 +59,9 @@ Public Class Wiz_EnterSNCustomerCode
 
     End Sub
     ''' <summary>
-    ''' Properties are copied into WebActivation before activation. If AddLicense throws, the error
-    ''' is shown and False keeps the wizard on this page; FireOnFinish runs only after AddLicense
-    ''' succeeds.
+    ''' Properties are copied into WebActivation before activation. If activation or AddLicense
+    ''' throws, the error is shown and False keeps the wizard on this page; FireOnFinish runs only
+    ''' after AddLicense succeeds.
     ''' </summary>
     Public Overrides Function CanPerformNextStep() As Boolean
         If ComboBoxCustomerCode.Text = String.Empty OrElse _
@@ -74,7 +74,7 @@ Public Class Wiz_EnterSNCustomerCode
                 WebActivation.ActivateLicenses()
             Catch ex As Exception
                 Utilities.ShowError(My.Resources.ErrorReturningLicense & ControlChars.NewLine & ControlChars.NewLine & ex.Message)
-                Return True
+                Return False
             End Try
             Try
                 m_config.AddLicense(WebActivation.LicenseFiles)

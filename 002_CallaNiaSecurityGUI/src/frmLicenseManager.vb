@@ -855,6 +855,8 @@ Friend Class frmLicenseManager
     ''' DialogResult stays OK only when the close runs through to the end.
     ''' </summary>
     Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' Disposing the form below ends its modal loop; Mono raises the closing again after that.
+        If Me.IsDisposed Then Exit Sub
         Me.DialogResult = Windows.Forms.DialogResult.OK
         ' Closing is refused while a background refresh or service change runs, because its
         ' completion handler still updates the tree and menus.

@@ -32,6 +32,7 @@ namespace Infragistics.Win.UltraWinTree
         private int m_UpdateCount;
         private bool m_ImagesDirty;
         private bool m_Sorting;
+        internal bool m_Removing;
 
         public new event BeforeNodeSelectEventHandler BeforeSelect;
         public new event AfterNodeSelectEventHandler AfterSelect;
@@ -156,7 +157,7 @@ namespace Infragistics.Win.UltraWinTree
         protected override void OnBeforeSelect(TreeViewCancelEventArgs e)
         {
             base.OnBeforeSelect(e);
-            if (m_Sorting) return;
+            if (m_Sorting || m_Removing) return;
             UltraTreeNode node = e.Node as UltraTreeNode;
             if (node != null && !node.Enabled)
             {
@@ -171,7 +172,7 @@ namespace Infragistics.Win.UltraWinTree
         protected override void OnAfterSelect(TreeViewEventArgs e)
         {
             base.OnAfterSelect(e);
-            if (m_Sorting) return;
+            if (m_Sorting || m_Removing) return;
             if (AfterSelect != null) AfterSelect(this, new SelectEventArgs(new SelectedNodesCollection(e.Node)));
         }
 

@@ -39,6 +39,23 @@ namespace Infragistics.Win.UltraWinTree
             }
         }
 
+        /// <summary>Removes the node with no select events; a removed selected node leaves the tree with no selection.</summary>
+        public new void Remove()
+        {
+            UltraTree tree = TreeView as UltraTree;
+            bool selected = IsSelected;
+            if (tree != null) tree.m_Removing = true;
+            try
+            {
+                base.Remove();
+                if (selected) tree.SelectedNode = null;
+            }
+            finally
+            {
+                if (tree != null) tree.m_Removing = false;
+            }
+        }
+
         /// <summary>Setting True selects the node in its tree (raising the select events), False clears the selection.</summary>
         public bool Selected
         {

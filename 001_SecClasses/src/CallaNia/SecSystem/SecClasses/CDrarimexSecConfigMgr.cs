@@ -154,10 +154,6 @@ namespace CallaNia.SecSystem.SecClasses
 		/// <summary>Adds the server, or replaces the one of the same name.</summary>
 		public override void AddServerConfig(SServerConfigData serverConfig)
 		{
-			if (string.IsNullOrEmpty(serverConfig.Name))
-			{
-				throw new DrarimexSecException("The server has no name.");
-			}
 			RemoveServerConfig(serverConfig);
 			XmlNode server = Module1.AppendXmlAttributeNode(GetSection(CDrarimexSecUtils.XmlNodeName_Servers), CDrarimexSecUtils.XmlNodeName_Server, CDrarimexSecUtils.XmlAttr_Name, serverConfig.Name, m_Xml);
 			m_Xml.SetXmlAttributeValue((XmlElement)server, CDrarimexSecUtils.XmlAttr_Address, serverConfig.Address ?? "");
