@@ -8,9 +8,28 @@ using Xunit;
 
 namespace SecClasses.Tests
 {
-	public class SecSystemTests
+	public class SecSystemTests : IDisposable
 	{
 		private static readonly string ConfigFile = CDrarimexSecUtils.GetConfigFilePath(false).Replace('\\', Path.DirectorySeparatorChar);
+		private static readonly string[] MachineConfig = new[] { ConfigFile, CDrarimexSecUtils.GetConfigFilePath(true).Replace('\\', Path.DirectorySeparatorChar) }
+			.SelectMany(f => new[] { f, f + ".bak" }).ToArray();
+		private readonly byte[][] m_KeptConfig = MachineConfig.Select(f => File.Exists(f) ? File.ReadAllBytes(f) : null).ToArray();
+
+		/// <summary>Puts the machine's config files back as the test found them.</summary>
+		public void Dispose()
+		{
+			for (int i = 0; i < MachineConfig.Length; i++)
+			{
+				if (m_KeptConfig[i] == null)
+				{
+					File.Delete(MachineConfig[i]);
+				}
+				else
+				{
+					File.WriteAllBytes(MachineConfig[i], m_KeptConfig[i]);
+				}
+			}
+		}
 
 		private static IDrarimexSecSystem NewSystem(bool fresh)
 		{

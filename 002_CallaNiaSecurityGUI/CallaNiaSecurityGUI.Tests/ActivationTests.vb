@@ -56,6 +56,7 @@ Namespace Licensing
 
     <Collection("Licence jobs")>
     Public Class ActivationTests
+        Inherits KeptConfig
         Implements IClassFixture(Of VendorStandIn)
 
         Private ReadOnly m_StandIn As VendorStandIn
@@ -87,6 +88,7 @@ Namespace Licensing
 
                 wiz.ButtonNext.PerformClick()
                 Assert.Equal(R.ErrorReturningLicense & vbLf & vbLf & R.ERR_2, Assert.Single(answers.Texts).Replace(vbCr, ""))
+                Assert.Same(page, wiz.Panel1.Controls(0))
                 wiz.Close()
             End Using
             Dim saved As New UserAppSettings
@@ -100,7 +102,13 @@ Namespace Licensing
                 Dim page As Wiz_ActivationInstructions = Assert.IsType(Of Wiz_ActivationInstructions)(wiz.Panel1.Controls(0))
                 Assert.StartsWith(R.ActivationInstructions, page.TextBox1.Text)
                 For Each device As LockDevice In LicensingEngine.GetLockDevices()
-                    Assert.Contains(Utilities.GetLockTypeDescription(device.Type) & " - " & device.Code, page.TextBox1.Text)
+                    Assert.Contains(Utilities.GetLockTypeDescription(device.Type) & " - " & device.Code, page.TextBox1.Lines)
+                Next
+                ' Each line of the text is shown on one line of the box and ends inside it.
+                For Each line As String In page.TextBox1.Lines.Where(Function(l) l <> "")
+                    Dim last As Integer = page.TextBox1.Text.IndexOf(line) + line.Length - 1
+                    Assert.Equal(page.TextBox1.GetLineFromCharIndex(last - line.Length + 1), page.TextBox1.GetLineFromCharIndex(last))
+                    Assert.InRange(page.TextBox1.GetPositionFromCharIndex(last).X, 0, page.TextBox1.ClientSize.Width - 20)
                 Next
 
                 page.ToolStripButton2.PerformClick()

@@ -10,6 +10,7 @@ Namespace Licensing
 
     <Collection("Licence jobs")>
     Public Class LicenseJobTests
+        Inherits KeptConfig
 
         <Fact>
         Public Sub PropertiesFeaturesAndAuthorizedUsersOfAFloatingLicenceOnTheServer()
@@ -25,14 +26,16 @@ Namespace Licensing
                 Assert.Equal({"1 One", "2 Two"}, frm.DataGridView1.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(0).Value & " " & r.Cells(1).Value))
 
                 frm.DataGridViewAuthorizedUsers.Rows.Add("ann@pc1")
+                frm.DataGridViewAuthorizedUsers.Rows.Add("bob@pc1")
                 SelectLicence(frm, 302)
                 Assert.Equal(2, frm.TabControl1.TabPages.Count)
-                Dim saved As New CDrarimexSecSystem
-                saved.Init(1033, True)
-                Assert.Contains("ann@pc1", saved.GetConfigManager().GetAuthorizedUsers("SN301").Cast(Of String)())
+                Assert.Equal({"ann@pc1", "bob@pc1"}, Saved(True).GetAuthorizedUsers("SN301").Cast(Of String)())
+
+                SelectLicence(frm, 301)
+                frm.DataGridViewAuthorizedUsers.Rows.RemoveAt(0)
+                SelectLicence(frm, 302)
+                Assert.Equal({"bob@pc1"}, Saved(True).GetAuthorizedUsers("SN301").Cast(Of String)())
             Finally
-                ConfigOf(frm).oSecConfigMgr.RemoveFromAuthorizedList("ann@pc1", "SN301")
-                ConfigOf(frm).oSecConfigMgr.Save()
                 ShutDroppingDefaults(frm)
                 Drop(301, 302)
             End Try
@@ -50,6 +53,10 @@ Namespace Licensing
                 frm.CM_Default.PerformClick()
                 Assert.True(cfg.DefaultLicenseExists_OEM_Product_Activation(lic))
                 Assert.Equal({2, 1}, {NodeOf(frm, 311).LeftImages.Count, NodeOf(frm, 312).LeftImages.Count})
+                Assert.Contains(Saved(False).DefaultLicenseRequests.Cast(Of CDrarimexSecLicenseRequest)(), Function(d) (d.OemId, d.ProductType, d.ActivationId).Equals((41, 1, 311)))
+                Dim other As frmLicenseManager = Open(True)
+                Assert.Equal({2, 1}, {NodeOf(other, 311).LeftImages.Count, NodeOf(other, 312).LeftImages.Count})
+                Shut(other)
 
                 Raise(frm.UltraTree1, "OnDoubleClick", EventArgs.Empty)
                 Assert.False(cfg.DefaultLicenses.ContainsKey("41-1"))
@@ -173,6 +180,7 @@ Namespace Licensing
 
     <Collection("Licence jobs")>
     Public Class LicenceRuleTests
+        Inherits KeptConfig
 
         <Fact>
         Public Sub LicenceRequestStopsForAMissingLockAnExpiryOrAnSmcDateNotAfterTheBuildDate()

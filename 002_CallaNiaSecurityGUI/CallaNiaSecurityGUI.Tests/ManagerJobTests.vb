@@ -12,20 +12,23 @@ Imports R = CallaNia.SecurityGUI.My.Resources.Resources
 Namespace Manager
 
     Public Class ManagerJobTests
+        Inherits KeptConfig
 
         <Fact>
         Public Sub ClientManagerShowsConfigurationAndLocalAndTheRefreshFeedback()
-            Dim frm As frmLicenseManager = Open(True)
-            Try
-                Dim root As UltraTreeNode = frm.UltraTree1.Nodes(0)
-                Assert.Equal(R.Configuration, root.Text)
-                Assert.Equal(R.Local, root.Nodes(0).Text)
-                Assert.Equal(Server.eServerType.Local, CType(root.Nodes(0).Tag, Server).ServerType)
-                Assert.Contains(R.BeginRefresh, frm.TextBoxOutput.Text)
-                Assert.Contains(R.RefreshComplete, frm.TextBoxOutput.Text)
-            Finally
-                Shut(frm)
-            End Try
+            Dim root As UltraTreeNode = Nothing
+            Dim output As String = Nothing
+            Using answers As New Answers(CloseWhenLoaded(Sub(frm)
+                                                             root = frm.UltraTree1.Nodes(0)
+                                                             output = frm.TextBoxOutput.Text
+                                                         End Sub))
+                Call New GUI().OpenClientLicenseManagerModal(1033)
+            End Using
+            Assert.Equal(R.Configuration, root.Text)
+            Assert.Equal(R.Local, root.Nodes(0).Text)
+            Assert.Equal(Server.eServerType.Local, CType(root.Nodes(0).Tag, Server).ServerType)
+            Assert.Contains(R.BeginRefresh, output)
+            Assert.Contains(R.RefreshComplete, output)
         End Sub
 
         <Fact>
@@ -34,19 +37,24 @@ Namespace Manager
             cfg.AddServerConfig(New SServerConfigData With {.Name = "localhost", .Address = "localhost", .Port = cfg.ServerPort})
             cfg.Save()
             LicensingEngine.StopService()
-            Dim frm As frmLicenseManager = Open(False)
-            Dim host As Func(Of UltraTreeNode) = Function() NodeOf(frm, Function(t) TypeOf t Is ServerLocalHost)
+            Dim seen As New List(Of (Text As String, Running As Boolean))
+            Dim clicks As Action(Of frmLicenseManager) =
+                Sub(frm)
+                    Dim host As Func(Of UltraTreeNode) = Function() NodeOf(frm, Function(t) TypeOf t Is ServerLocalHost)
+                    For Each click As ToolStripItem In {frm.TB_StartServer, frm.CM_StopService, frm.CM_StartService, frm.TB_StopServer}
+                        host().Selected = True
+                        click.PerformClick()
+                        WaitLoaded(frm)
+                        seen.Add((host().Text, LicensingEngine.ServiceRunning))
+                    Next
+                End Sub
             Try
-                For Each item As (Click As ToolStripItem, Running As Boolean) In New(ToolStripItem, Boolean)() {(frm.TB_StartServer, True), (frm.CM_StopService, False), (frm.CM_StartService, True), (frm.TB_StopServer, False)}
-                    Assert.Equal("localhost (" & If(item.Running, R.STOPPED, R.STARTED) & ")", host().Text)
-                    host().Selected = True
-                    item.Click.PerformClick()
-                    WaitLoaded(frm)
-                    Assert.Equal(item.Running, LicensingEngine.ServiceRunning)
-                Next
-                Assert.Equal("localhost (" & R.STOPPED & ")", host().Text)
+                Using answers As New Answers(CloseWhenLoaded(clicks))
+                    Call New GUI().OpenServerLicenseManagerModal(1033)
+                End Using
+                Dim stopped As String = "localhost (" & R.STOPPED & ")", started As String = "localhost (" & R.STARTED & ")"
+                Assert.Equal({(started, True), (stopped, False), (started, True), (stopped, False)}, seen)
             Finally
-                Shut(frm)
                 LicensingEngine.StopService()
             End Try
         End Sub
@@ -107,7 +115,8 @@ Namespace Manager
                     Assert.Equal({Environment.UserDomainName & "0"}, browsed)
                 End Using
                 WaitLoaded(frm)
-                Dim node As UltraTreeNode = NodeOf(frm, Function(t) TypeOf t Is ServerServer)
+                Dim office As Func(Of UltraTreeNode) = Function() NodeOf(frm, Function(t) TypeOf t Is ServerServer AndAlso CType(t, Server).Address = "lichost.test")
+                Dim node As UltraTreeNode = office()
                 Assert.Equal("Office", node.Text)
                 Dim added As SServerConfigData = Saved(False).GetServersConfig().Cast(Of SServerConfigData)().Single(Function(s) s.Name = "Office")
                 Assert.Equal(("lichost.test", 7001, False), (added.Address, added.Port, added.Inactive))
@@ -117,6 +126,10 @@ Namespace Manager
                 Using answers As New Answers(DialogResult.OK)
                     props("Active").SetValue(srv, False)
                     props("Port").SetValue(srv, 7002)
+                    ' A blank name is saved, so a later save of another setting keeps the server.
+                    props("Name").SetValue(srv, "")
+                    TypeDescriptor.GetProperties(ConfigOf(frm))("LogLevel").SetValue(ConfigOf(frm), ConfigOf(frm).LogLevel)
+                    Assert.Equal("", Saved(False).GetServersConfig().Cast(Of SServerConfigData)().Single(Function(s) s.Address = "lichost.test").Name)
                     props("Name").SetValue(srv, "Office2")
                     Assert.Equal({R.YouMustRestartServerForPortChangeToTakeAffect}, answers.Texts)
                 End Using
@@ -129,11 +142,10 @@ Namespace Manager
                     Assert.Equal({R.DeleteServer & " Office2, " & R.AreYouSure}, answers.Texts)
                 End Using
                 WaitLoaded(frm)
-                Assert.Null(NodeOf(frm, Function(t) TypeOf t Is ServerServer))
+                Assert.Null(office())
                 Assert.DoesNotContain("Office2", ServerNames(Saved(False)))
             Finally
                 Shut(frm)
-                DropServers(False, "Office", "Office2")
             End Try
         End Sub
 
@@ -189,13 +201,25 @@ Namespace Manager
         End Sub
 
         <Fact>
-        Public Sub LicenceRequestWithoutALicenceAsksToActivateOneAndReturnsFalseOnNo()
+        Public Sub LicenceRequestWithoutALicenceAsksToActivateOneAndReturnsFalseOnNoOrAfterTheWizardOnYes()
             Dim request As New CDrarimexSecLicenseRequest With {.OemId = 61, .ProductType = 1}
+            Dim question As String = R.NoValidLicensesAvailable & vbLf & vbLf & R.WouldYouLikeToActivateANewLicense
             Using answers As New Answers(CloseWhenLoaded(), DialogResult.No)
                 Assert.False(New GUI().GetLicenseRequestData(1033, request, Date.Today.ToOADate()))
-                Assert.Equal({R.NoValidLicensesAvailable & vbLf & vbLf & R.WouldYouLikeToActivateANewLicense}, answers.Texts)
+                Assert.Equal({question}, answers.Texts)
             End Using
             Assert.Equal(-1, request.ActivationId)
+
+            Dim wizards As Integer
+            Dim cancel As Action(Of Form) = Sub(f)
+                                                wizards += 1
+                                                CType(f, AddWizard).ButtonCancel.PerformClick()
+                                            End Sub
+            Using answers As New Answers(CloseWhenLoaded(), DialogResult.Yes, cancel, DialogResult.Yes, cancel)
+                Assert.False(New GUI().GetLicenseRequestData(1033, request, Date.Today.ToOADate()))
+                Assert.Equal({question}, answers.Texts)
+            End Using
+            Assert.Equal(1, wizards)
         End Sub
 
         <Fact>

@@ -6,6 +6,7 @@ Imports R = CallaNia.SecurityGUI.My.Resources.Resources
 Namespace Manager
 
     Public Class ManagerRuleTests
+        Inherits KeptConfig
 
         Private Shared Function Connection(ByVal Name As String, ByVal Address As String, Optional ByVal Inactive As Boolean = False) As SServerConfigData
             Return New SServerConfigData With {.Name = Name, .Address = Address, .Port = 7001, .Inactive = Inactive}

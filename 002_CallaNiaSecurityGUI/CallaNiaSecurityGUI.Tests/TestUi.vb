@@ -56,6 +56,21 @@ Friend NotInheritable Class Answers
     End Sub
 End Class
 
+''' <summary>Keeps the machine's security-system config files as a test finds them and puts them back after it.</summary>
+Public MustInherit Class KeptConfig
+    Implements IDisposable
+
+    Private Shared ReadOnly Files As String() = {CDrarimexSecUtils.GetConfigFilePath(False), CDrarimexSecUtils.GetConfigFilePath(True)} _
+        .SelectMany(Function(f) {f, f & ".bak"}).Select(Function(f) f.Replace("\"c, Path.DirectorySeparatorChar)).ToArray()
+    Private ReadOnly m_Kept As Byte()() = Files.Select(Function(f) If(File.Exists(f), File.ReadAllBytes(f), Nothing)).ToArray()
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For i As Integer = 0 To Files.Length - 1
+            If m_Kept(i) Is Nothing Then File.Delete(Files(i)) Else File.WriteAllBytes(Files(i), m_Kept(i))
+        Next
+    End Sub
+End Class
+
 ''' <summary>
 ''' The licence manager as a user opens it, the config files it keeps, and licence records in the
 ''' licensing-engine stand-in.
@@ -87,13 +102,16 @@ Friend Module Ui
         Frm.Dispose()
     End Sub
 
-    ''' <summary>Answers the licence manager of a licence request: once it has loaded, First runs on it, then it is closed.</summary>
+    ''' <summary>
+    ''' Answers the licence manager of a licence request: once it has loaded, First runs on it, then
+    ''' it is closed as by its title bar's close button (WM_CLOSE).
+    ''' </summary>
     Friend Function CloseWhenLoaded(Optional ByVal First As Action(Of frmLicenseManager) = Nothing) As Action(Of Form)
         Return Sub(f)
                    Dim frm As frmLicenseManager = CType(f, frmLicenseManager)
                    WaitLoaded(frm)
                    If First IsNot Nothing Then First(frm)
-                   frm.Close()
+                   GetType(Form).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {Message.Create(frm.Handle, &H10, IntPtr.Zero, IntPtr.Zero)})
                End Sub
     End Function
 
@@ -124,14 +142,6 @@ Friend Module Ui
     Friend Function ServerNames(ByVal Cfg As IDrarimexSecConfigMgr) As String()
         Return Cfg.GetServersConfig().Cast(Of SServerConfigData)().Select(Function(s) s.Name).ToArray()
     End Function
-
-    Friend Sub DropServers(ByVal IsServer As Boolean, ByVal ParamArray Names() As String)
-        Dim cfg As IDrarimexSecConfigMgr = Saved(IsServer)
-        For Each name As String In Names
-            cfg.RemoveServerConfig(New SServerConfigData With {.Name = name})
-        Next
-        cfg.Save()
-    End Sub
 
     ''' <summary>Clicks a tile of the add wizard's first page, then Next.</summary>
     Friend Function Choose(ByVal Tile As Func(Of Wiz_ChooseOption, SelectionControl)) As Action(Of Form)
