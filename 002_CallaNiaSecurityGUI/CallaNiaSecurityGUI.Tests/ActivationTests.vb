@@ -106,8 +106,8 @@ Namespace Licensing
                 Next
                 ' Each line of the text is shown on one line of the box and ends inside it.
                 For Each line As String In page.TextBox1.Lines.Where(Function(l) l <> "")
-                    Dim last As Integer = page.TextBox1.Text.IndexOf(line) + line.Length - 1
-                    Assert.Equal(page.TextBox1.GetLineFromCharIndex(last - line.Length + 1), page.TextBox1.GetLineFromCharIndex(last))
+                    Dim first As Integer = page.TextBox1.Text.IndexOf(line), last As Integer = first + line.Length - 1
+                    Assert.Equal(page.TextBox1.GetLineFromCharIndex(first), page.TextBox1.GetLineFromCharIndex(last))
                     Assert.InRange(page.TextBox1.GetPositionFromCharIndex(last).X, 0, page.TextBox1.ClientSize.Width - 20)
                 Next
 

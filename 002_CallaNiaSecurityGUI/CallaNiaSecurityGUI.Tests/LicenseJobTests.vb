@@ -36,7 +36,7 @@ Namespace Licensing
                 SelectLicence(frm, 302)
                 Assert.Equal({"bob@pc1"}, Saved(True).GetAuthorizedUsers("SN301").Cast(Of String)())
             Finally
-                ShutDroppingDefaults(frm)
+                Shut(frm)
                 Drop(301, 302)
             End Try
         End Sub
@@ -68,7 +68,7 @@ Namespace Licensing
                 frm.CM_RemoveDefault.PerformClick()
                 Assert.False(cfg.DefaultLicenseExists_OEM_Product_Activation(lic))
             Finally
-                ShutDroppingDefaults(frm)
+                Shut(frm)
                 Drop(311, 312)
             End Try
         End Sub
@@ -102,7 +102,7 @@ Namespace Licensing
                 Assert.Empty(ConfigOf(frm).oSecConfigMgr.GetAuthorizedUsers("SN321"))
                 Assert.DoesNotContain(LicensingEngine.QueryLicenses("", 0), Function(r) r.ActivationId = 321)
             Finally
-                ShutDroppingDefaults(frm)
+                Shut(frm)
                 Drop(321)
                 File.Delete(rec.FilePath)
             End Try
@@ -128,7 +128,7 @@ Namespace Licensing
                     Assert.All(answers.Texts, Sub(t) Assert.Contains("refused", t))
                 End Using
             Finally
-                ShutDroppingDefaults(frm)
+                Shut(frm)
                 Drop(331, 332)
             End Try
         End Sub
@@ -156,7 +156,7 @@ Namespace Licensing
                 Assert.Equal(Replace(R.DeactivationConfirm, "[LicenseName]", "Licence 341"), confirm)
                 Assert.False(finishAfterRefusal)
             Finally
-                ShutDroppingDefaults(frm)
+                Shut(frm)
                 Drop(341)
             End Try
         End Sub
@@ -228,7 +228,7 @@ Namespace Licensing
                 Assert.False(defaults.ContainsKey("48-1"))
                 Assert.Equal(383, CType(defaults("48-2"), CDrarimexSecLicenseRequest).ActivationId)
             Finally
-                ShutDroppingDefaults(frm)
+                Shut(frm)
                 Drop(381, 382, 383)
             End Try
         End Sub
@@ -241,7 +241,7 @@ Namespace Licensing
                 For Each isClient As Boolean In {True, False}
                     Dim frm As frmLicenseManager = Open(isClient)
                     Assert.Equal({Not isClient, isClient}, {NodeOf(frm, 391) IsNot Nothing, NodeOf(frm, 392) IsNot Nothing})
-                    ShutDroppingDefaults(frm)
+                    Shut(frm)
                 Next
             Finally
                 Drop(391, 392)

@@ -63,7 +63,7 @@ Namespace Manager
         Public Sub ConfigurationFoldersAndLogLevelChangeInTheGridAndPersistAMissingFolderIsRefused()
             Dim frm As frmLicenseManager = Open(True)
             Dim cfg As Configuration = ConfigOf(frm)
-            Dim before As (Licences As String, Log As String, Level As EDrarimexLogLevel) = (cfg.oSecConfigMgr.LicenseDirPath, cfg.LogFolder, cfg.LogLevel)
+            Dim logFolder As String = cfg.LogFolder
             Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "lm-licences")).FullName
             Try
                 Assert.Same(cfg, frm.PropertyGrid1.SelectedObject)
@@ -75,10 +75,8 @@ Namespace Manager
                     Assert.Equal({New DirectoryNotFoundException().Message}, answers.Texts)
                 End Using
                 Dim stored As IDrarimexSecConfigMgr = Saved(False)
-                Assert.Equal((dir, before.Log, EDrarimexLogLevel.eDebug), (stored.LicenseDirPath, stored.LogDirPath, stored.LogLevel))
+                Assert.Equal((dir, logFolder, EDrarimexLogLevel.eDebug), (stored.LicenseDirPath, stored.LogDirPath, stored.LogLevel))
             Finally
-                cfg.oSecConfigMgr.LicenseDirPath = before.Licences
-                cfg.LogLevel = before.Level
                 Shut(frm)
             End Try
         End Sub
@@ -226,7 +224,6 @@ Namespace Manager
         Public Sub AboutBoxAndTrustedStorageRepairOpenAndHostCallsTakeTheirOwnErrorPaths()
             Dim frm As frmLicenseManager = Open(True)
             Dim cfg As Configuration = ConfigOf(frm)
-            Dim before As String = cfg.oSecConfigMgr.LicenseDirPath
             Dim repair As String = Path.Combine(Path.GetTempPath(), "lm-job.tspwd")
             IO.File.WriteAllText(repair, "repair")
             Try
@@ -254,7 +251,6 @@ Namespace Manager
                     Assert.Equal({R.InvalidLicenseFolderPath & vbLf & vbLf & missing}, answers.Texts)
                 End Using
             Finally
-                cfg.oSecConfigMgr.LicenseDirPath = before
                 Shut(frm)
                 IO.File.Delete(repair)
             End Try

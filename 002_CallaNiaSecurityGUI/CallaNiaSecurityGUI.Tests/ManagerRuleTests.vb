@@ -41,20 +41,16 @@ Namespace Manager
             Dim cfg As New ServerConfiguration(True, 1033, Nothing, Nothing)
             Dim host As New ServerLocalHost(New SServerConfigData With {.Name = "localhost", .Address = "localhost", .Port = cfg.ServerPort}, cfg.oSecConfigMgr, Server.eServerType.ServerLocalHost)
             Dim props As PropertyDescriptorCollection = TypeDescriptor.GetProperties(host)
-            Try
-                Assert.True(props("BrivorioTngTimeout").IsBrowsable)
-                Assert.False(TypeDescriptor.GetProperties(New ServerServer(Connection("Remote", "lichost.test"), cfg.oSecConfigMgr, Server.eServerType.Server))("BrivorioTngTimeout").IsBrowsable)
-                props("BrivorioTngTimeout").SetValue(host, "45")
-                Assert.Equal(("45", 45), (host.BrivorioTngTimeout, Saved(True).GetProductTimeoutLimitInMinutes(55)))
-                host.BrivorioTngTimeout = "0"
-                Assert.Equal("", host.BrivorioTngTimeout)
-                host.BrivorioTngTimeout = ""
-                Assert.Equal(("", -1), (host.BrivorioTngTimeout, Saved(True).GetProductTimeoutLimitInMinutes(55)))
-                Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Sub() host.Brivorio20xxTimeout = "soon")
-                Assert.Equal(R.ErrorSaving & " " & R.property_brivorio20xxtimeout_displayname, ex.Message)
-            Finally
-                host.BrivorioTngTimeout = ""
-            End Try
+            Assert.True(props("BrivorioTngTimeout").IsBrowsable)
+            Assert.False(TypeDescriptor.GetProperties(New ServerServer(Connection("Remote", "lichost.test"), cfg.oSecConfigMgr, Server.eServerType.Server))("BrivorioTngTimeout").IsBrowsable)
+            props("BrivorioTngTimeout").SetValue(host, "45")
+            Assert.Equal(("45", 45), (host.BrivorioTngTimeout, Saved(True).GetProductTimeoutLimitInMinutes(55)))
+            host.BrivorioTngTimeout = "0"
+            Assert.Equal("", host.BrivorioTngTimeout)
+            host.BrivorioTngTimeout = ""
+            Assert.Equal(("", -1), (host.BrivorioTngTimeout, Saved(True).GetProductTimeoutLimitInMinutes(55)))
+            Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Sub() host.Brivorio20xxTimeout = "soon")
+            Assert.Equal(R.ErrorSaving & " " & R.property_brivorio20xxtimeout_displayname, ex.Message)
         End Sub
 
         <Fact>
@@ -75,22 +71,15 @@ Namespace Manager
                 Assert.Equal(before + 1, Saved(True).ServerPort)
             Finally
                 LicensingEngine.StopService()
-                cfg.ServerPort = before
             End Try
         End Sub
 
         <Fact>
         Public Sub ABlankLogFolderFallsBackToTempAndIsSaved()
             Dim cfg As New Configuration(False, 1033, Nothing, Nothing)
-            Dim before As String = cfg.oSecConfigMgr.LogDirPath
-            Try
-                cfg.oSecConfigMgr.LogDirPath = ""
-                Assert.Equal(Environment.GetEnvironmentVariable("TEMP"), cfg.LogFolder)
-                Assert.Equal(Environment.GetEnvironmentVariable("TEMP"), Saved(False).LogDirPath)
-            Finally
-                cfg.oSecConfigMgr.LogDirPath = before
-                cfg.Save()
-            End Try
+            cfg.oSecConfigMgr.LogDirPath = ""
+            Assert.Equal(Environment.GetEnvironmentVariable("TEMP"), cfg.LogFolder)
+            Assert.Equal(Environment.GetEnvironmentVariable("TEMP"), Saved(False).LogDirPath)
         End Sub
 
         <Fact>

@@ -182,17 +182,6 @@ Friend Module Ui
         End Try
     End Function
 
-    ''' <summary>Drops the defaults the licence tests' licences got, then shuts the manager.</summary>
-    Friend Sub ShutDroppingDefaults(ByVal Frm As frmLicenseManager)
-        WaitLoaded(Frm)
-        Dim cfg As Configuration = ConfigOf(Frm)
-        For Each key As String In cfg.DefaultLicenses.Keys.Cast(Of String)().Where(Function(k) Val(k) >= 40).ToList()
-            cfg.DefaultLicenses.Remove(key)
-        Next
-        cfg.SaveDefaultLicenses()
-        Shut(Frm)
-    End Sub
-
     Friend Function SelectLicence(ByVal Frm As frmLicenseManager, ByVal Id As Integer) As License
         WaitLoaded(Frm)
         Frm.UltraTree1.Nodes(0).Selected = True
