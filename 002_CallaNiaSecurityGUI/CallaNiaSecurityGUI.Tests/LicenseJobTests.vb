@@ -222,14 +222,16 @@ Namespace Licensing
             Put(381, 48, 1, EDrarimexLockType.EDPT_NODELOCK_MAC)
             Put(382, 48, 1, EDrarimexLockType.EDPT_NODELOCK_MAC)
             Put(383, 48, 2, EDrarimexLockType.EDPT_NODELOCK_MAC)
+            Put(384, 1, 48, EDrarimexLockType.EDPT_NODELOCK_MAC)
             Dim frm As frmLicenseManager = Open(True)
             Try
                 Dim defaults As Hashtable = ConfigOf(frm).DefaultLicenses
                 Assert.False(defaults.ContainsKey("48-1"))
                 Assert.Equal(383, CType(defaults("48-2"), CDrarimexSecLicenseRequest).ActivationId)
+                Assert.Equal(384, CType(defaults("1-48"), CDrarimexSecLicenseRequest).ActivationId)
             Finally
                 Shut(frm)
-                Drop(381, 382, 383)
+                Drop(381, 382, 383, 384)
             End Try
         End Sub
 

@@ -83,6 +83,18 @@ Namespace Manager
         End Sub
 
         <Fact>
+        Public Sub RegistryValuesComeBackAsTheDefaultsType()
+            Dim reg As New cRegistry
+            Dim key As String = "Software\CallaNia\Tests"
+            reg.SetRegValue(cRegistry.RootNode.CurrentUser, key, "Amount", 12.5D)
+            Try
+                Assert.Equal(CObj(12.5D), reg.GetRegValue(cRegistry.RootNode.CurrentUser, key, "Amount", 0D))
+            Finally
+                reg.DeleteKey(cRegistry.RootNode.CurrentUser, key)
+            End Try
+        End Sub
+
+        <Fact>
         Public Sub LockTypeDescriptionsNameTheTenKnownCodesAndCallTheRestUnknown()
             Dim known As List(Of String) = {1, 2, 3, 4, 5, 6, 7, 8, 11, 12}.Select(Function(t) Utilities.GetLockTypeDescription(t)).ToList()
             Assert.Equal(10, known.Distinct().Count())

@@ -165,11 +165,10 @@ Public Class AddWizard
 
     ''' <summary>
     ''' Kept here rather than in the chooser, because the chooser is recreated each time step 1 is
-    ''' shown. The chooser is given the option too, since its Next check reads it.
+    ''' shown.
     ''' </summary>
     Private Sub m_WizChooseOptions_OnSelectionChange(ByVal Sender As Object, ByVal e As SelectionChangedEventArg) Handles m_WizChooseOptions.OnSelectionChange
         m_SelectedWizOption = e.SelectedOption
-        m_WizChooseOptions.SelectedWizOption = e.SelectedOption
     End Sub
 
     Private Sub m_CurrentWizControl_SetBackButtonStatus(ByVal Sender As Object, ByVal e As GUIStatusEventArgs) Handles m_CurrentWizControl.SetBackButtonStatus

@@ -32,6 +32,7 @@ Public Class DeactivateWizard
     Private Sub SetStep(ByVal [Step] As Integer)
         ButtonNext.Enabled = False
         ButtonBack.Enabled = False
+        If m_CurrentWizControl IsNot Nothing Then m_CurrentWizControl.Dispose()
         Panel1.Controls.Clear()
         ButtonBack.Visible = True
         m_CurrentStep = [Step]
@@ -90,7 +91,8 @@ Public Class DeactivateWizard
     End Sub
 
     Private Sub m_CurrentWizControl_SetBackButtonStatus(ByVal Sender As System.Object, ByVal e As CallaNia.SecurityGUI.GUIStatusEventArgs) Handles m_CurrentWizControl.SetBackButtonStatus
-        ' The Enabled flag sets visibility here. An empty caption keeps the current text.
+        ' The Enabled flag sets visibility too. An empty caption keeps the current text.
+        ButtonBack.Enabled = e.Enabled
         ButtonBack.Visible = e.Enabled
         If e.Caption <> "" Then
             ButtonBack.Text = e.Caption

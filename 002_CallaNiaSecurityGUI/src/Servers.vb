@@ -122,12 +122,12 @@ Friend Class Servers
         oSecRNLMLicRequestData = New CDrarimexSecLicenseRequest
 
         Dim serverList As IList = Nothing
-        ' A failure to read the server list is ignored, and the refresh ends with only the Local
+        ' A failure to read the server list is reported, and the refresh ends with only the Local
         ' entry.
         Try
             serverList = Me.Parent.oSecConfigMgr.GetServersConfig()
         Catch ex As Exception
-
+            Me.Parent.PostException(ex)
         End Try
 
         If Not (serverList Is Nothing) Then
@@ -236,7 +236,7 @@ Friend Class Servers
             If licCollection.Count = 1 Then
                 'SS-18955, FV-646, 13 March 2009
                 'The list shouldn't have bundle only, otherwise exception would occur.
-                If licCollection(0).OEMId <> eOEMId.CallaNia AndAlso licCollection(0).ProductType <> ProductId.eBundle Then
+                If licCollection(0).OEMId <> eOEMId.CallaNia OrElse licCollection(0).ProductType <> ProductId.eBundle Then
                     Parent.SetDefaultLicense(licCollection(0))
                 End If
             End If

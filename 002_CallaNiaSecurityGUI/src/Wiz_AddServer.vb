@@ -19,8 +19,8 @@ Public Class Wiz_AddServer
         FireSetNextButtonStatus(True, My.Resources.WizFinishButton)
         MyBase.Initialize(oConfiguration)
         m_timer = New Timer()
-        ' Every 250 ms the tick re-enables Next only when all three boxes are filled, so the
-        ' enabled state set above lasts only until the first tick.
+        ' Every 250 ms the tick re-enables Next only when the server and port boxes are filled, so
+        ' the enabled state set above lasts only until the first tick.
         m_timer.Interval = 250
         m_timer.Start()
     End Sub
@@ -120,7 +120,7 @@ Public Class Wiz_AddServer
     End Sub
 
     Private Function CanProceeed() As Boolean
-        If TextBoxName.Text = "" OrElse TextBoxPort.Text = "" OrElse TextBoxServer.Text = "" Then
+        If TextBoxPort.Text = "" OrElse TextBoxServer.Text = "" Then
             Return False
         End If
         Return True

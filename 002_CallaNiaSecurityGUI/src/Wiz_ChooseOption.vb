@@ -95,22 +95,22 @@ Public Class Wiz_ChooseOption
     End Sub
 
     Private Sub SC_ConnectToInternet_OnSelect(ByVal Sender As Object, ByVal e As System.EventArgs) Handles SC_ConnectToInternet.OnSelect
-        SelectControl(Sender)
+        SelectedWizOption = eWizOption.ConnectToInternet
         RaiseEvent OnSelectionChange(Me, New SelectionChangedEventArg(eWizOption.ConnectToInternet))
     End Sub
 
     Private Sub SC_AddServer_OnSelect(ByVal Sender As Object, ByVal e As System.EventArgs) Handles SC_AddServer.OnSelect
-        SelectControl(Sender)
+        SelectedWizOption = eWizOption.AddServerConnection
         RaiseEvent OnSelectionChange(Me, New SelectionChangedEventArg(eWizOption.AddServerConnection))
     End Sub
 
     Private Sub SC_AddLicenseFile_OnSelect(ByVal Sender As Object, ByVal e As System.EventArgs) Handles SC_AddLicenseFile.OnSelect
-        SelectControl(Sender)
+        SelectedWizOption = eWizOption.AddLicenseFile
         RaiseEvent OnSelectionChange(Me, New SelectionChangedEventArg(eWizOption.AddLicenseFile))
     End Sub
 
     Private Sub SC_ActivateInstructions_OnSelect(ByVal Sender As Object, ByVal e As System.EventArgs) Handles SC_ActivateInstructions.OnSelect
-        SelectControl(Sender)
+        SelectedWizOption = eWizOption.ActivateInstructions
         RaiseEvent OnSelectionChange(Me, New SelectionChangedEventArg(eWizOption.ActivateInstructions))
     End Sub
 
@@ -119,26 +119,26 @@ Public Class Wiz_ChooseOption
     ''' event is raised before the click so listeners see the choice first.
     ''' </summary>
     Private Sub SC_ActivateInstructions_OnDoubleClickControl(ByVal Sender As Object, ByVal e As System.EventArgs) Handles SC_ActivateInstructions.OnDoubleClickControl
-        SelectControl(Sender)
+        SelectedWizOption = eWizOption.ActivateInstructions
         RaiseEvent OnSelectionChange(Me, New SelectionChangedEventArg(eWizOption.ActivateInstructions))
         Me.PerformNextClick()
     End Sub
 
 
     Private Sub SC_AddLicenseFile_OnDoubleClickControl(ByVal Sender As Object, ByVal e As System.EventArgs) Handles SC_AddLicenseFile.OnDoubleClickControl
-        SelectControl(Sender)
+        SelectedWizOption = eWizOption.AddLicenseFile
         RaiseEvent OnSelectionChange(Me, New SelectionChangedEventArg(eWizOption.AddLicenseFile))
         Me.PerformNextClick()
     End Sub
 
     Private Sub SC_AddServer_OnDoubleClickControl(ByVal Sender As Object, ByVal e As System.EventArgs) Handles SC_AddServer.OnDoubleClickControl
-        SelectControl(Sender)
+        SelectedWizOption = eWizOption.AddServerConnection
         RaiseEvent OnSelectionChange(Me, New SelectionChangedEventArg(eWizOption.AddServerConnection))
         Me.PerformNextClick()
     End Sub
 
     Private Sub SC_ConnectToInternet_OnDoubleClickControl(ByVal Sender As Object, ByVal e As System.EventArgs) Handles SC_ConnectToInternet.OnDoubleClickControl
-        SelectControl(Sender)
+        SelectedWizOption = eWizOption.ConnectToInternet
         RaiseEvent OnSelectionChange(Me, New SelectionChangedEventArg(eWizOption.ConnectToInternet))
         Me.PerformNextClick()
     End Sub

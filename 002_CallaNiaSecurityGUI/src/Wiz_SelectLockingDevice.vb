@@ -19,6 +19,7 @@ Public Class Wiz_SelectLockingDevice
         MyBase.Initialize(oConfiguration)
 
         'create the imagelist, add images to it and assign it to the treeview
+        If (Not m_ImageList Is Nothing) Then m_ImageList.Dispose()
         m_ImageList = New ImageList
         ' These keys must match the ImageKey strings assigned in RefreshList.
         Dim images As New images

@@ -23,16 +23,16 @@ Friend Class cRegistry
         Try
             Select Case Root
                 Case RootNode.ClassesRoot
-                    Microsoft.Win32.Registry.ClassesRoot.CreateSubKey("Software\AdminTest")
+                    Microsoft.Win32.Registry.ClassesRoot.CreateSubKey("Software\AdminTest").Close()
                     Microsoft.Win32.Registry.ClassesRoot.DeleteSubKey("Software\AdminTest")
                 Case RootNode.CurrentConfig
-                    Microsoft.Win32.Registry.CurrentConfig.CreateSubKey("Software\AdminTest")
+                    Microsoft.Win32.Registry.CurrentConfig.CreateSubKey("Software\AdminTest").Close()
                     Microsoft.Win32.Registry.CurrentConfig.DeleteSubKey("Software\AdminTest")
                 Case RootNode.CurrentUser
-                    Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\AdminTest")
+                    Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\AdminTest").Close()
                     Microsoft.Win32.Registry.CurrentUser.DeleteSubKey("Software\AdminTest")
                 Case RootNode.LocalMachine
-                    Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\AdminTest")
+                    Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\AdminTest").Close()
                     Microsoft.Win32.Registry.LocalMachine.DeleteSubKey("Software\AdminTest")
             End Select
             Return True
@@ -44,9 +44,8 @@ Friend Class cRegistry
     Public Function IsX64() As Boolean
         Dim sVersion As String
         sVersion = System.Environment.OSVersion.Version.ToString
-        ' Only an OS version string starting with "5.2" counts as 64-bit here; every other version
-        ' returns False.
-        If sVersion.StartsWith("5.2") Then
+        ' An OS version string starting with "5.2", or any 64-bit Windows, counts as 64-bit here.
+        If sVersion.StartsWith("5.2") OrElse (Environment.OSVersion.Platform = PlatformID.Win32NT AndAlso Environment.Is64BitOperatingSystem) Then
             Return True
         End If
         Return False
@@ -71,9 +70,8 @@ Friend Class cRegistry
             If IsX64() Then
                 ' Replace with wow6432node added
                 If InStr(LCase(KeyName), "wow6432node") = 0 Then
-                    ' Count -1 with text compare replaces every "Software\" in the path, in any
-                    ' case.
-                    KeyName = Replace(KeyName, "Software\", "Software\Wow6432node\", 1, -1, CompareMethod.Text)
+                    ' Count 1 with text compare replaces the leading "Software\" only, in any case.
+                    KeyName = Replace(KeyName, "Software\", "Software\Wow6432node\", 1, 1, CompareMethod.Text)
                 End If
             End If
         End If
@@ -251,7 +249,7 @@ Friend Class cRegistry
         ElseIf RetDefault.GetType.Equals(GetType(Int64)) Then
             RetVal = CLng(RetVal)
         ElseIf RetDefault.GetType.Equals(GetType(Decimal)) Then
-            RetVal = CLng(RetVal)
+            RetVal = CDec(RetVal)
         End If
 
         Return RetVal
@@ -310,6 +308,8 @@ Friend Class cRegistry
                     Key.Close()
                     Key = Nothing
                 End Try
+            Else
+                Key.Close()
             End If
         End If
     End Sub
@@ -327,14 +327,15 @@ Friend Class cRegistry
         End If
         For Each subKey In RootKey.GetSubKeyNames
             tmpKey = RootKey.OpenSubKey(subKey)
+            If tmpKey Is Nothing Then Continue For
             SubKeys.Add(tmpKey)
             EnumSubKeyNames(tmpKey, SubKeys)
         Next subKey
     End Sub
 
     ''' <summary>
-    ''' Uses only the FixKey path. CreateSubKey creates the key if it is absent. A missing value
-    ''' throws, and that is swallowed.
+    ''' Uses only the FixKey path. A missing key is left alone. A missing value throws, and that
+    ''' is swallowed.
     ''' </summary>
     Public Sub DeleteValue(ByVal Root As RootNode, ByVal KeyName As String, ByVal ValueName As String)
 
@@ -346,13 +347,13 @@ Friend Class cRegistry
 
         Select Case Root
             Case RootNode.ClassesRoot
-                Key = Microsoft.Win32.Registry.ClassesRoot.CreateSubKey(KeyName)
+                Key = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(KeyName, True)
             Case RootNode.CurrentConfig
-                Key = Microsoft.Win32.Registry.CurrentConfig.CreateSubKey(KeyName)
+                Key = Microsoft.Win32.Registry.CurrentConfig.OpenSubKey(KeyName, True)
             Case RootNode.CurrentUser
-                Key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(KeyName)
+                Key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(KeyName, True)
             Case RootNode.LocalMachine
-                Key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(KeyName)
+                Key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(KeyName, True)
         End Select
 
         If Not Key Is Nothing Then

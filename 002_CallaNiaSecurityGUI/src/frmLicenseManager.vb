@@ -319,6 +319,7 @@ Friend Class frmLicenseManager
     End Function
 
     Private Sub BackgroundWorkerRefresh_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorkerRefresh.RunWorkerCompleted
+        If e.Error IsNot Nothing Then m_Configuration.PostException(e.Error)
         Me.RefreshTreeNodes()
         EndProcessing()
         SetGuiState()

@@ -25,16 +25,16 @@ Namespace IxriRia
             Try
                 Select Case Root
                     Case RootNode.ClassesRoot
-                        Microsoft.Win32.Registry.ClassesRoot.CreateSubKey("Software\AdminTest")
+                        Microsoft.Win32.Registry.ClassesRoot.CreateSubKey("Software\AdminTest").Close()
                         Microsoft.Win32.Registry.ClassesRoot.DeleteSubKey("Software\AdminTest")
                     Case RootNode.CurrentConfig
-                        Microsoft.Win32.Registry.CurrentConfig.CreateSubKey("Software\AdminTest")
+                        Microsoft.Win32.Registry.CurrentConfig.CreateSubKey("Software\AdminTest").Close()
                         Microsoft.Win32.Registry.CurrentConfig.DeleteSubKey("Software\AdminTest")
                     Case RootNode.CurrentUser
-                        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\AdminTest")
+                        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\AdminTest").Close()
                         Microsoft.Win32.Registry.CurrentUser.DeleteSubKey("Software\AdminTest")
                     Case RootNode.LocalMachine
-                        Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\AdminTest")
+                        Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\AdminTest").Close()
                         Microsoft.Win32.Registry.LocalMachine.DeleteSubKey("Software\AdminTest")
                 End Select
                 Return True
@@ -88,7 +88,7 @@ Namespace IxriRia
             If bCorrect AndAlso IsX64 Then
                 ' Keys that already contain wow6432node are skipped, so the segment is never added
                 ' twice.
-                If InStr(KeyName, "wow6432node") = 0 Then
+                If InStr(LCase(KeyName), "wow6432node") = 0 Then
                     KeyName = Mid$(KeyName, 10)
                     KeyName = "software\wow6432node\" + KeyName
                 End If
@@ -110,13 +110,13 @@ Namespace IxriRia
             InKeys = New List(Of String)
             Select Case Root
                 Case RootNode.ClassesRoot
-                    CurKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(KeyName)
+                    CurKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(KeyS)
                 Case RootNode.CurrentConfig
-                    CurKey = Microsoft.Win32.Registry.CurrentConfig.OpenSubKey(KeyName)
+                    CurKey = Microsoft.Win32.Registry.CurrentConfig.OpenSubKey(KeyS)
                 Case RootNode.CurrentUser
-                    CurKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(KeyName)
+                    CurKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(KeyS)
                 Case RootNode.LocalMachine
-                    CurKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(KeyName)
+                    CurKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(KeyS)
             End Select
             If CurKey Is Nothing Then
                 Return InKeys
@@ -125,6 +125,7 @@ Namespace IxriRia
             For Each NewKeyS In CurKey.GetSubKeyNames()
                 InKeys.Add(NewKeyS)
             Next
+            CurKey.Close()
 
             Return InKeys
         End Function
@@ -155,6 +156,7 @@ Namespace IxriRia
                     RetVal = CurKey.GetValue(ValueName)
                 Catch ex As System.Exception
                 Finally
+                    CurKey.Close()
                     CurKey = Nothing
                 End Try
             End If
@@ -178,6 +180,7 @@ Namespace IxriRia
                         RetVal = CurKey.GetValue(ValueName)
                     Catch ex As System.Exception
                     Finally
+                        CurKey.Close()
                         CurKey = Nothing
                     End Try
                 End If
@@ -230,6 +233,7 @@ Namespace IxriRia
                     CurKey.SetValue(ValueName, Value)
                 Catch ex
                 Finally
+                    CurKey.Close()
                     CurKey = Nothing
                 End Try
             End If
@@ -253,6 +257,7 @@ Namespace IxriRia
             For Each keyname In SubNames
                 ' Open Subkey, and add it.
                 SubKey = RootKey.OpenSubKey(keyname)
+                If SubKey Is Nothing Then Continue For
                 SubKeys.Add(SubKey)
 
                 ' Keep doing this until no more subkeys exists.
@@ -260,8 +265,7 @@ Namespace IxriRia
             Next
         End Sub
         ''' <summary>
-        ''' The key is opened with CreateSubKey, so a missing key gets created even though only a
-        ''' value is removed. A missing value is ignored.
+        ''' The key is opened for writing only if it exists; a missing key or value is ignored.
         ''' </summary>
         Public Shared Sub DeleteValue(ByVal Root As RootNode, ByVal KeyName As String, ByVal ValueName As String)
             Dim CurKey As RegistryKey = Nothing
@@ -271,19 +275,20 @@ Namespace IxriRia
             If KeyName Is Nothing Then Exit Sub
             Select Case Root
                 Case RootNode.ClassesRoot
-                    CurKey = Microsoft.Win32.Registry.ClassesRoot.CreateSubKey(KeyName)
+                    CurKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(KeyName, True)
                 Case RootNode.CurrentConfig
-                    CurKey = Microsoft.Win32.Registry.CurrentConfig.CreateSubKey(KeyName)
+                    CurKey = Microsoft.Win32.Registry.CurrentConfig.OpenSubKey(KeyName, True)
                 Case RootNode.CurrentUser
-                    CurKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(KeyName)
+                    CurKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(KeyName, True)
                 Case RootNode.LocalMachine
-                    CurKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(KeyName)
+                    CurKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(KeyName, True)
             End Select
             If Not (CurKey Is Nothing) Then
                 Try
                     CurKey.DeleteValue(ValueName)
                 Catch ex As Exception
                 Finally
+                    CurKey.Close()
                     CurKey = Nothing
                 End Try
             End If
