@@ -67,8 +67,11 @@ namespace BRIVORIO.NotificationManager.Tests
             vm.LoadLicenses();
             Assert.False(vm.Processing);
             Assert.Empty(vm.Licenses);
+            var notified = new List<string>();
+            vm.PropertyChanged += (s, e) => notified.Add(e.PropertyName);
 
             Raise(vm, "LicenseUpdateCheckProcessor_OnCheckForUpdatesFinished", await CheckAgainstV1(StandIn.License("SN-3", 21, 10, int.MaxValue)));
+            Assert.Subset(new HashSet<string>(notified), new HashSet<string> { "UpdateColumnVisible", "UpdateAllVisible" });
             LicenseDataViewModel row = vm.Licenses.Single();
             Assert.Equal(DateTime.Today.AddDays(10).ToShortDateString(), row.LicenseExpiration);
             Assert.Equal(Resources.NA, row.SmcExpirationDate);
@@ -85,6 +88,8 @@ namespace BRIVORIO.NotificationManager.Tests
             Assert.True(rows.UpdateAllVisible);
             var changed = new List<string>();
             rows.Licenses[1].PropertyChanged += (s, e) => changed.Add(e.PropertyName);
+            rows.PropertyChanged += (s, e) => notified.Add(e.PropertyName);
+            notified.Clear();
 
             rows.ProcessLicensesForRenewal(new List<DpLicenseData> { rows.Licenses[1].LicenseInfo.DpLicenseData });
             StandIn.WaitFor(() => !rows.Processing);
@@ -97,6 +102,7 @@ namespace BRIVORIO.NotificationManager.Tests
             Assert.False(rows.Licenses[0].HasErrors);
             Assert.Equal(Resources.UpdateLicense, rows.Licenses[0].UpdateString);
             Assert.False(rows.UpdateAllVisible);
+            Assert.Contains("UpdateColumnVisible", notified);
         }
 
         [Fact]

@@ -21,7 +21,7 @@ namespace BRIVORIO.NotificationManager.Converters
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
             bool val = value is Visibility && (Visibility)value == System.Windows.Visibility.Visible ? true : false;
-            if (parameter != null && (bool)parameter)
+            if (parameter != null && Boolean.Parse((String)parameter))
             {
                 val = !val;
             }

@@ -20,8 +20,8 @@ namespace BRIVORIO.NotificationManager.Converters
 
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
-            bool val = (value is Visibility && (Visibility)value == System.Windows.Visibility.Visible);
-            if (parameter != null && (bool)parameter)
+            bool val = (value is Visibility && (Visibility)value != System.Windows.Visibility.Visible);
+            if (parameter != null && Boolean.Parse((string)parameter))
             {
                 val = !val;
             }

@@ -85,6 +85,7 @@ namespace BRIVORIO.NotificationManager.Licensing.ViewModel
                 Licenses.Add(new LicenseDataViewModel(data));
             }
 
+            NotifyPropertyChanged("UpdateColumnVisible");
             NotifyPropertyChanged("UpdateAllVisible");
             Processing = false;
 
@@ -134,6 +135,7 @@ namespace BRIVORIO.NotificationManager.Licensing.ViewModel
                 }
             }
             
+            NotifyPropertyChanged("UpdateColumnVisible");
             NotifyPropertyChanged("UpdateAllVisible");
             Processing = false;
         }
