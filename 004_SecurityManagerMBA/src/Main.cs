@@ -37,6 +37,7 @@ namespace SecurityManager.MBA
         private MainViewModel _mainVm;
         private Application _application;
         private string _faultyReleatedBundleId;
+        private bool _faultyReleatedBundleReplanned;
         private MainWindow mainWindow;
         private FeatureList _features = new FeatureList();
         private bool _clientIsInstalled;
@@ -118,7 +119,7 @@ namespace SecurityManager.MBA
                     break;
             }
 
-            var application = new Application();
+            _application = new Application();
             // Detect starts before the OS prompt, so detection callbacks can run while a message
             // box is still open.
             Engine.Detect();
@@ -195,7 +196,7 @@ namespace SecurityManager.MBA
             }
             // Blocks until the window closes. The 1602 that follows is the fallback code if Exit
             // has not already called Engine.Quit.
-            application.Run(mainWindow);
+            _application.Run(mainWindow);
             Engine.Quit(1602);
         }
 
@@ -366,8 +367,6 @@ namespace SecurityManager.MBA
                     });
                     args.Result = Result.Error;
                     Engine.Quit(1603);
-                    // Nothing in Main assigns _application, so Shutdown does nothing and the
-                    // process ends through Engine.Quit.
                     Shutdown();
                     return;
                   }
@@ -626,7 +625,7 @@ namespace SecurityManager.MBA
             }
 
             // hack to update failty bundle
-            if (args.Version.Build >= 645 && args.Version.Build < 672)
+            if (!_faultyReleatedBundleReplanned && args.Version.Build >= 645 && args.Version.Build < 672)
             {
                 _faultyReleatedBundleId = args.ProductCode;
             }
@@ -683,9 +682,14 @@ namespace SecurityManager.MBA
 
         private void Shutdown()
         {
-            // Null-conditional calls, because _application is never set in quiet runs.
-            _application?.Shutdown();
-            _application?.MainWindow?.Close();
+            // _application is never set in quiet runs. Engine callbacks come on the engine's
+            // thread and a close may come from the window's own closing, so it is queued on the
+            // application's dispatcher.
+            _application?.Dispatcher.BeginInvoke(new Action(() =>
+            {
+                _application.Shutdown();
+                _application.MainWindow?.Close();
+            }));
         }
 
         private Version CurrentVersion => Engine.VersionVariables["WixBundleVersion"];
@@ -782,7 +786,7 @@ namespace SecurityManager.MBA
                         Engine.Log(LogLevel.Error, "The same version is already installed.");
                         Engine.Quit(1603);
                         args.Result = Result.Error;
-                      _application?.Shutdown(1603);
+                      _application?.Dispatcher.BeginInvoke(new Action(() => _application.Shutdown(1603)));
                         return;
                 }
             }
@@ -867,12 +871,13 @@ namespace SecurityManager.MBA
             base.OnPlanComplete(args);
             _mainVm.MaximumProgressValue = 100;
             _mainVm.CurrentProgressValue = 100;
-            // Clears the flag before detecting again, so the second plan pass reaches Apply
-            // instead of looping.
+            // Clears the id before detecting again, and the second detection does not set it again,
+            // so the second plan pass reaches Apply instead of looping.
             if (_faultyReleatedBundleId != null)
             {
                 // the faultry bundle could have leftovers that need to be replanned to open a separate UAC prompt
                 _faultyReleatedBundleId = null;
+                _faultyReleatedBundleReplanned = true;
                 Engine.Detect();
                 return;
             }

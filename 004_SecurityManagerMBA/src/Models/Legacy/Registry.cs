@@ -42,8 +42,6 @@ namespace SecurityManager.MBA.Models.Legacy
             {
                 case RootNode.ClassesRoot:
                     rk = RegistryKey.OpenBaseKey(RegistryHive.ClassesRoot, RegistryView.Registry64);
-                    // The handle returned by OpenSubKey is never disposed here; only its presence
-                    // is tested.
                     rk = rk.OpenSubKey(sNewValue);
                     break;
                 case RootNode.CurrentConfig:
@@ -71,6 +69,7 @@ namespace SecurityManager.MBA.Models.Legacy
             }
             if (rk != null)
             {
+                rk.Dispose();
                 return true;
             }
             return false;
@@ -89,19 +88,19 @@ namespace SecurityManager.MBA.Models.Legacy
                 switch (Root)
                 {
                     case RootNode.ClassesRoot:
-                        RegistryKey.OpenBaseKey(RegistryHive.ClassesRoot, RegistryView.Registry64).CreateSubKey("Software\\AdminTest");
+                        RegistryKey.OpenBaseKey(RegistryHive.ClassesRoot, RegistryView.Registry64).CreateSubKey("Software\\AdminTest").Dispose();
                         RegistryKey.OpenBaseKey(RegistryHive.ClassesRoot, RegistryView.Registry64).DeleteSubKey("Software\\AdminTest");
                         break;
                     case RootNode.CurrentConfig:
-                        RegistryKey.OpenBaseKey(RegistryHive.CurrentConfig, RegistryView.Registry64).CreateSubKey("Software\\AdminTest");
+                        RegistryKey.OpenBaseKey(RegistryHive.CurrentConfig, RegistryView.Registry64).CreateSubKey("Software\\AdminTest").Dispose();
                         RegistryKey.OpenBaseKey(RegistryHive.CurrentConfig, RegistryView.Registry64).DeleteSubKey("Software\\AdminTest");
                         break;
                     case RootNode.CurrentUser:
-                        RegistryKey.OpenBaseKey(RegistryHive.CurrentUser, RegistryView.Registry64).CreateSubKey("Software\\AdminTest");
+                        RegistryKey.OpenBaseKey(RegistryHive.CurrentUser, RegistryView.Registry64).CreateSubKey("Software\\AdminTest").Dispose();
                         RegistryKey.OpenBaseKey(RegistryHive.CurrentUser, RegistryView.Registry64).DeleteSubKey("Software\\AdminTest");
                         break;
                     case RootNode.LocalMachine:
-                        RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64).CreateSubKey("Software\\AdminTest");
+                        RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64).CreateSubKey("Software\\AdminTest").Dispose();
                         RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64).DeleteSubKey("Software\\AdminTest");
                         break;
                 }
@@ -237,6 +236,7 @@ namespace SecurityManager.MBA.Models.Legacy
                 }
                 finally
                 {
+                    rk.Dispose();
                     rk = null;
                 }
             }
@@ -275,6 +275,7 @@ namespace SecurityManager.MBA.Models.Legacy
                     }
                     finally
                     {
+                        rk.Dispose();
                         rk = null;
                     }
                 }
@@ -337,6 +338,7 @@ namespace SecurityManager.MBA.Models.Legacy
                 }
                 finally
                 {
+                    rk.Dispose();
                     rk = null;
                 }
             }
@@ -359,17 +361,18 @@ namespace SecurityManager.MBA.Models.Legacy
             foreach (string subkey in RootKey.GetSubKeyNames())
             {
                 sKeyName = subkey;
-                // OpenSubKey can give null for a key that cannot be opened; the next recursive
-                // call then throws on the null key.
+                // OpenSubKey can give null for a key that cannot be opened; that key is skipped.
                 rkTemp = RootKey.OpenSubKey(sKeyName);
+                if (rkTemp == null)
+                    continue;
                 SubKeys.Add(rkTemp);
                 EnumSubKeyNames(rkTemp, ref SubKeys);
             }
         }
 
         /// <summary>
-        /// Opens the key with CreateSubKey, so a missing key is created even though it only has a
-        /// value removed. Errors, including a missing value, are dropped.
+        /// Opens the key for writing only if it exists. Errors, including a missing value, are
+        /// dropped.
         /// </summary>
         public static void DeleteValue(RootNode Root, string KeyName, string ValueName)
         {
@@ -386,16 +389,16 @@ namespace SecurityManager.MBA.Models.Legacy
             switch (Root)
             {
                 case RootNode.ClassesRoot:
-                    rk = RegistryKey.OpenBaseKey(RegistryHive.ClassesRoot, RegistryView.Registry64).CreateSubKey(KeyName);
+                    rk = RegistryKey.OpenBaseKey(RegistryHive.ClassesRoot, RegistryView.Registry64).OpenSubKey(KeyName, true);
                     break;
                 case RootNode.CurrentConfig:
-                    rk = RegistryKey.OpenBaseKey(RegistryHive.CurrentConfig, RegistryView.Registry64).CreateSubKey(KeyName);
+                    rk = RegistryKey.OpenBaseKey(RegistryHive.CurrentConfig, RegistryView.Registry64).OpenSubKey(KeyName, true);
                     break;
                 case RootNode.CurrentUser:
-                    rk = RegistryKey.OpenBaseKey(RegistryHive.CurrentUser, RegistryView.Registry64).CreateSubKey(KeyName);
+                    rk = RegistryKey.OpenBaseKey(RegistryHive.CurrentUser, RegistryView.Registry64).OpenSubKey(KeyName, true);
                     break;
                 case RootNode.LocalMachine:
-                    rk = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64).CreateSubKey(KeyName);
+                    rk = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64).OpenSubKey(KeyName, true);
                     break;
             }
             if (rk != null)
@@ -409,6 +412,7 @@ namespace SecurityManager.MBA.Models.Legacy
                 }
                 finally
                 {
+                    rk.Dispose();
                     rk = null;
                 }
             }
