@@ -50,12 +50,12 @@ namespace BRIVORIO.NotificationManager.Tests
                 LicenseProcessingEventArgs checkResult = await CheckAgainstV1(StandIn.License("SN-1", 11, 5, 400));
                 Assert.Equal("The renewal of licence SN-1 was refused.", checkResult.ProcessingResults[0].Message.Split('\n')[0]);
                 Assert.False(checkResult.ProcessingResults[0].CanUpdate);
-                Raise(monitor, "LicenseUpdateProcessor_OnCheckForUpdatesFinished", checkResult);
+                Raise(monitor, "LicenseUpdateCheckProcessor_OnCheckForUpdatesFinished", checkResult);
                 Assert.Equal(Resources.ExpiredLicensesFound, Program.TrayApp.NotifyIcon.BalloonTipText);
 
                 // Auto-renew mode renews a licence that can be updated; the API refuses.
                 var renewable = Default.CreateLicenceInfo(StandIn.License("SN-2", 12, 400, 400), false, true, "");
-                Raise(monitor, "LicenseUpdateProcessor_OnCheckForUpdatesFinished", new LicenseProcessingEventArgs { ProcessingResults = new List<ILicenseInfo> { renewable } });
+                Raise(monitor, "LicenseUpdateCheckProcessor_OnCheckForUpdatesFinished", new LicenseProcessingEventArgs { ProcessingResults = new List<ILicenseInfo> { renewable } });
                 StandIn.WaitFor(() => Program.TrayApp.NotifyIcon.BalloonTipText == Resources.ErrorUpdatingLicenseFile);
             }
         }

@@ -16,13 +16,13 @@ namespace BRIVORIO.NotificationManager.Licensing
             if (Utilities.SecurityExists())
                 CheckForUpdates(false);
 
-            TimeSpan UpdateCheckInterval = new TimeSpan(ConfigurationSettings.UpdateCheckIntervalDays,
+            TimeSpan updateCheckInterval = new TimeSpan(ConfigurationSettings.UpdateCheckIntervalDays,
                                                          ConfigurationSettings.UpdateCheckIntervalHours,
                                                          ConfigurationSettings.UpdateCheckIntervalMinutes,
                                                          ConfigurationSettings.UpdateCheckIntervalSeconds);
 
             SmcUpdateCheckTimer = new Timer();
-            SmcUpdateCheckTimer.Interval = UpdateCheckInterval.TotalMilliseconds;
+            SmcUpdateCheckTimer.Interval = updateCheckInterval.TotalMilliseconds;
             SmcUpdateCheckTimer.Elapsed += SmcUpdateCheckTimer_Elapsed;
             SmcUpdateCheckTimer.Start();
         }
@@ -49,11 +49,11 @@ namespace BRIVORIO.NotificationManager.Licensing
             }
 
             LicenseUpdateCheckProcessor = new LicenseUpdateCheckProcessor();
-            LicenseUpdateCheckProcessor.OnCheckForUpdatesFinished += LicenseUpdateProcessor_OnCheckForUpdatesFinished;
+            LicenseUpdateCheckProcessor.OnCheckForUpdatesFinished += LicenseUpdateCheckProcessor_OnCheckForUpdatesFinished;
             LicenseUpdateCheckProcessor.ProcessLicensesForUpdateCheck();
         }
 
-        private void LicenseUpdateProcessor_OnCheckForUpdatesFinished(object sender, LicenseProcessingEventArgs e)
+        private void LicenseUpdateCheckProcessor_OnCheckForUpdatesFinished(object sender, LicenseProcessingEventArgs e)
         {
             int smcExpCheckDays = ConfigurationSettings.SmcExpirationCheckDays;
             int licenseExpCheckDays = ConfigurationSettings.LicenseExpirationCheckDays;
@@ -81,7 +81,7 @@ namespace BRIVORIO.NotificationManager.Licensing
             if (updateLicenseInfos.Count > 0)
                 StartLicenseUpdates(updateLicenseInfos);
 
-            LicenseUpdateCheckProcessor.OnCheckForUpdatesFinished -= LicenseUpdateProcessor_OnCheckForUpdatesFinished;
+            LicenseUpdateCheckProcessor.OnCheckForUpdatesFinished -= LicenseUpdateCheckProcessor_OnCheckForUpdatesFinished;
         }
 
         private void StartLicenseUpdates(List<DpLicenseData> licenseInfo)

@@ -25,10 +25,10 @@ namespace BRIVORIO.NotificationManager.Licensing
         {
             if (CurrentLicenses != null)
             {
-                foreach (DpLicenseData ul in CurrentLicenses)
+                foreach (DpLicenseData license in CurrentLicenses)
                 {
-                    if (ul.SerialNumber == licenseKey && ul.ActivationId == activationId)
-                        return ul;
+                    if (license.SerialNumber == licenseKey && license.ActivationId == activationId)
+                        return license;
                 }
             }
 
@@ -41,12 +41,12 @@ namespace BRIVORIO.NotificationManager.Licensing
 
             var licensingParams = new List<LicensingInputParameters>();
 
-            foreach (var ul in CurrentLicenses)
+            foreach (var license in CurrentLicenses)
             {
-                var licParams = new LicensingInputParameters(ul.SerialNumber,
-                                                             ul.ActivationId.ToString(),
-                                                             ul.CustomerCode,
-                                                             ul.ProductType);
+                var licParams = new LicensingInputParameters(license.SerialNumber,
+                                                             license.ActivationId.ToString(),
+                                                             license.CustomerCode,
+                                                             license.ProductType);
                 licensingParams.Add(licParams);
             }
 
@@ -112,8 +112,8 @@ namespace BRIVORIO.NotificationManager.Licensing
 
                 if (File.Exists(filepath))
                 {
-                    var securitySytem = new SecuritySystem();
-                    success = securitySytem.AddLicense(filepath, 
+                    var securitySystem = new SecuritySystem();
+                    success = securitySystem.AddLicense(filepath, 
                                                        Convert.ToInt32(licenseInfo.NewActivationId), 
                                                        licenseInfo.DpLicenseData.OemId, 
                                                        licenseInfo.DpLicenseData.ProductType,

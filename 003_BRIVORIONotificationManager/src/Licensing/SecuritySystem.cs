@@ -61,7 +61,7 @@ namespace BRIVORIO.NotificationManager.Licensing
             string exe = Utilities.GetSecurityWrapperExePath();
             if (File.Exists(exe))
             {
-                Process test = new Process();
+                Process process = new Process();
                 var psi = new ProcessStartInfo {
                     FileName = exe,
                     Arguments = @"/WriteLicenses"
@@ -69,9 +69,9 @@ namespace BRIVORIO.NotificationManager.Licensing
 
                 try
                 {
-                    test.StartInfo = psi;
-                    test.Start();
-                    test.WaitForExit();
+                    process.StartInfo = psi;
+                    process.Start();
+                    process.WaitForExit();
                 }
                 catch (Exception ex)
                 {
@@ -90,9 +90,9 @@ namespace BRIVORIO.NotificationManager.Licensing
                     }
                     else
                     {
-                        foreach (var l in dpLicenseDatas.Licenses)
+                        foreach (var license in dpLicenseDatas.Licenses)
                         {
-                            licenses.Add(l);
+                            licenses.Add(license);
                         }
                         return true;
                     }

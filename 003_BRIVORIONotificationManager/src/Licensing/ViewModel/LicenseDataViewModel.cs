@@ -11,9 +11,9 @@ namespace BRIVORIO.NotificationManager.Licensing.ViewModel
         private bool _hasErrors;
         private bool _canUpdate;
         
-        public LicenseDataViewModel(ILicenseInfo licenseinfo)
+        public LicenseDataViewModel(ILicenseInfo licenseInfo)
         {
-            LicenseInfo = licenseinfo;
+            LicenseInfo = licenseInfo;
             HasErrors = LicenseInfo.HasErrors;
             CanUpdate = LicenseInfo.CanUpdate;
             Message = LicenseInfo.Message;

@@ -9,12 +9,12 @@ namespace BRIVORIO.NotificationManager.Licensing.Model.Factory
             return new LicenseInfo(dpLicenseData, hasErrors, canUpdate, errorMessage);
         }
 
-        public static ILicenseInfo CreateLicenceInfo(DpLicenseData dpLicenseData, bool hasErrors, string licenseFile, string newAcivationId, string errorMessage)
+        public static ILicenseInfo CreateLicenceInfo(DpLicenseData dpLicenseData, bool hasErrors, string licenseFile, string newActivationId, string errorMessage)
         {
             return new LicenseInfo(dpLicenseData, hasErrors, !string.IsNullOrEmpty(licenseFile), errorMessage)
             {
                 LicenseFile = licenseFile,
-                NewActivationId = newAcivationId
+                NewActivationId = newActivationId
             };
         }
     }
