@@ -20,7 +20,7 @@ namespace BRIVORIO.NotificationManager.Converters
 
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
-            bool val = (value is Visibility && (Visibility)value != System.Windows.Visibility.Visible);
+            bool val = (value is Visibility && (Visibility)value != Visibility.Visible);
             if (parameter != null && Boolean.Parse((string)parameter))
             {
                 val = !val;
