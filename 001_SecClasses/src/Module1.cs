@@ -1,5 +1,4 @@
 using System;
-using System.Collections;
 using System.IO;
 using System.Text;
 using System.Runtime.InteropServices;
@@ -14,40 +13,23 @@ static class Module1
 
 	internal static XmlNode FindProductTimeoutNode(CXmlDocManipulator xmlDocManip, int productId)
 	{
-		IEnumerator enumerator = default(IEnumerator);
-		XmlNodeList xmlNodeList = null;
-		IDisposable disposable = default(IDisposable);
-		string value = null;
+		XmlNodeList productNodes = null;
+		string productIdText = null;
 		if (xmlDocManip == null)
 		{
 			throw new DrarimexSecException("Xml document is not valid.");
 		}
-		xmlNodeList = null;
 		XmlNode result = null;
-		if (xmlDocManip.GetXmlChildNodes(CDrarimexSecUtils.XmlNodePath_ProductTimeoutLimits, ref xmlNodeList) == 0 && xmlNodeList != null)
+		if (xmlDocManip.GetXmlChildNodes(CDrarimexSecUtils.XmlNodePath_ProductTimeoutLimits, ref productNodes) == 0 && productNodes != null)
 		{
-			enumerator = xmlNodeList.GetEnumerator();
-			try
+			foreach (XmlNode productNode in productNodes)
 			{
-				XmlNode xmlNode = default(XmlNode);
-				while (enumerator.MoveNext())
+				if (xmlDocManip.GetXmlAttributeValue((XmlElement)productNode, CDrarimexSecUtils.XmlAttr_ProductId, ref productIdText) == 0)
 				{
-					xmlNode = (XmlNode)enumerator.Current;
-					if (xmlDocManip.GetXmlAttributeValue((XmlElement)xmlNode, CDrarimexSecUtils.XmlAttr_ProductId, ref value) == 0)
+					if (CDrarimexSecUtils.GetInt32FromString(productIdText) == productId)
 					{
-						if (CDrarimexSecUtils.GetInt32FromString(value) == productId)
-						{
-							result = xmlNode;
-						}
+						result = productNode;
 					}
-				}
-			}
-			finally
-			{
-				disposable = (enumerator as IDisposable);
-				if (disposable != null)
-				{
-					disposable.Dispose();
 				}
 			}
 		}
