@@ -48,22 +48,22 @@ static class Module1
 
 	internal static void SetProductTimeoutLimit(CXmlDocManipulator xmlDocManip, int productId, int timeoutLimitInMinutes)
 	{
-		XmlElement anElm = null;
-		if (xmlDocManip.AddXmlChildNode(CDrarimexSecUtils.XmlNodePath_ProductTimeoutLimits, CDrarimexSecUtils.XmlNodeName_Product, CDrarimexSecUtils.ConfigSchemaNamespace, ref anElm) != 0)
+		XmlElement productElement = null;
+		if (xmlDocManip.AddXmlChildNode(CDrarimexSecUtils.XmlNodePath_ProductTimeoutLimits, CDrarimexSecUtils.XmlNodeName_Product, CDrarimexSecUtils.ConfigSchemaNamespace, ref productElement) != 0)
 		{
 			throw new DrarimexSecException(string.Format("Failed to add child node {0} to {1}", CDrarimexSecUtils.XmlNodeName_Product, CDrarimexSecUtils.XmlNodePath_ProductTimeoutLimits));
 		}
-		if (xmlDocManip.SetXmlAttributeValue(anElm, CDrarimexSecUtils.XmlAttr_ProductId, Convert.ToString(productId)) != 0)
+		if (xmlDocManip.SetXmlAttributeValue(productElement, CDrarimexSecUtils.XmlAttr_ProductId, Convert.ToString(productId)) != 0)
 		{
 			throw new DrarimexSecException(string.Format("Failed to set attribute value to {0}", CDrarimexSecUtils.XmlAttr_ProductId));
 		}
-		anElm.InnerText = Convert.ToString(timeoutLimitInMinutes);
+		productElement.InnerText = Convert.ToString(timeoutLimitInMinutes);
 	}
 
-	internal static XmlNode AppendXmlAttributeNode(XmlNode parentNode, string nodeName, string attributeName, string attributeValue, CXmlDocManipulator hXmlDocManip)
+	internal static XmlNode AppendXmlAttributeNode(XmlNode parentNode, string nodeName, string attributeName, string attributeValue, CXmlDocManipulator xmlDocManip)
 	{
-		XmlElement xmlElement = hXmlDocManip.GetDocument().CreateElement(nodeName, CDrarimexSecUtils.ConfigSchemaNamespace);
-		if (hXmlDocManip.AddXmlAttributeNode(xmlElement, attributeName, attributeValue) != 0)
+		XmlElement xmlElement = xmlDocManip.GetDocument().CreateElement(nodeName, CDrarimexSecUtils.ConfigSchemaNamespace);
+		if (xmlDocManip.AddXmlAttributeNode(xmlElement, attributeName, attributeValue) != 0)
 		{
 			throw new DrarimexSecException(string.Format("Failed to add child node {0} to {1}", CDrarimexSecUtils.XmlNodePath_BlackListedUser, CDrarimexSecUtils.XmlNodePath_BlackListedUser));
 		}
@@ -72,10 +72,10 @@ static class Module1
 
 	internal static string BuildBackupPath(string originalFilePath)
 	{
-		string text = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData);
-		text = text + CDrarimexSecUtils.BSlash + CDrarimexSecUtils.DefaultLogDir + CDrarimexSecUtils.BSlash;
-		text += Path.GetFileName(originalFilePath);
-		return text + ".bak";
+		string backupPath = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData);
+		backupPath = backupPath + CDrarimexSecUtils.BSlash + CDrarimexSecUtils.DefaultLogDir + CDrarimexSecUtils.BSlash;
+		backupPath += Path.GetFileName(originalFilePath);
+		return backupPath + ".bak";
 	}
 
 	internal static void CopyFileText(string source, string destination)
@@ -102,10 +102,10 @@ static class Module1
 	{
 		try
 		{
-			string text = BuildBackupPath(filePath);
-			if (File.Exists(text))
+			string backupPath = BuildBackupPath(filePath);
+			if (File.Exists(backupPath))
 			{
-				CopyFileText(text, filePath);
+				CopyFileText(backupPath, filePath);
 				return true;
 			}
 		}
