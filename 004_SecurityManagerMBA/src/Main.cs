@@ -20,8 +20,6 @@ using SecurityManager.MBA.Models;
 using System.Security.Policy;
 using System.Xml.Linq;
 using System.Security.Principal;
-using MessageBoxButtons = System.Windows.Forms.MessageBoxButtons;
-using MessageBoxIcon = System.Windows.Forms.MessageBoxIcon;
 
 namespace SecurityManager.MBA
 {
@@ -142,8 +140,8 @@ namespace SecurityManager.MBA
                         mainWindow.Dispatcher.Invoke(() =>
                         {
                             MessageBox.Show(mainWindow, Resources.Win10OS, Resources.WarningTitle,
-                            (MessageBoxButton)MessageBoxButtons.OK,
-                            (MessageBoxImage)MessageBoxIcon.Asterisk);
+                            MessageBoxButton.OK,
+                            MessageBoxImage.Asterisk);
                         });
                         break;
                     case "win8":
@@ -151,8 +149,8 @@ namespace SecurityManager.MBA
                         if (mainWindow.Dispatcher.Invoke(() =>
                         {
                             return MessageBox.Show(mainWindow, Resources.Win8OS, Resources.WarningTitle,
-                                    (MessageBoxButton)MessageBoxButtons.OK,
-                                    (MessageBoxImage)MessageBoxIcon.Hand);
+                                    MessageBoxButton.OK,
+                                    MessageBoxImage.Hand);
                         })
                         == MessageBoxResult.OK)
                         {
@@ -167,8 +165,8 @@ namespace SecurityManager.MBA
                         if (mainWindow.Dispatcher.Invoke(() =>
                         {
                             return MessageBox.Show(mainWindow, Resources.Win7OS, Resources.WarningTitle,
-                                    (MessageBoxButton)MessageBoxButtons.OK,
-                                    (MessageBoxImage)MessageBoxIcon.Hand);
+                                    MessageBoxButton.OK,
+                                    MessageBoxImage.Hand);
                         })
                         == MessageBoxResult.OK)
                         {
@@ -181,8 +179,8 @@ namespace SecurityManager.MBA
                         if (mainWindow.Dispatcher.Invoke(() =>
                         {
                             return MessageBox.Show(mainWindow, Resources.InvalidOS, Resources.WarningTitle,
-                                    (MessageBoxButton)MessageBoxButtons.OK,
-                                    (MessageBoxImage)MessageBoxIcon.Hand);
+                                    MessageBoxButton.OK,
+                                    MessageBoxImage.Hand);
                         })
                         == MessageBoxResult.OK)
                         {
@@ -362,8 +360,8 @@ namespace SecurityManager.MBA
                     mainWindow.Dispatcher.Invoke(() =>
                     {
                       MessageBox.Show(mainWindow, Resources.InstalledProductCheck, Resources.WarningTitle,
-                      (MessageBoxButton)MessageBoxButtons.OK,
-                      (MessageBoxImage)MessageBoxIcon.Asterisk);
+                      MessageBoxButton.OK,
+                      MessageBoxImage.Asterisk);
                     });
                     args.Result = Result.Error;
                     Engine.Quit(1603);
@@ -394,8 +392,8 @@ namespace SecurityManager.MBA
                     mainWindow.Dispatcher.Invoke(() =>
                     {
                       MessageBox.Show(mainWindow, Resources.InstalledProductCheck, Resources.WarningTitle,
-                      (MessageBoxButton)MessageBoxButtons.OK,
-                      (MessageBoxImage)MessageBoxIcon.Asterisk);
+                      MessageBoxButton.OK,
+                      MessageBoxImage.Asterisk);
                     });
                 }
 
@@ -660,8 +658,8 @@ namespace SecurityManager.MBA
                 mainWindow.Dispatcher.Invoke(() =>
                 {
                   MessageBox.Show(mainWindow, Resources.MoreRecentDetected, Resources.WarningTitle,
-                  (MessageBoxButton)MessageBoxButtons.OK,
-                  (MessageBoxImage)MessageBoxIcon.Asterisk);
+                  MessageBoxButton.OK,
+                  MessageBoxImage.Asterisk);
                 });
             }
             else if (EmdebbedToBrivorio)
@@ -670,8 +668,8 @@ namespace SecurityManager.MBA
                 mainWindow.Dispatcher.Invoke(() =>
                 {
                   MessageBox.Show(mainWindow, Resources.MoreRecentDetectedBRIVORIOBundle, Resources.WarningTitle,
-                  (MessageBoxButton)MessageBoxButtons.OK,
-                  (MessageBoxImage)MessageBoxIcon.Asterisk);
+                  MessageBoxButton.OK,
+                  MessageBoxImage.Asterisk);
                 });
             }
             // Cancel is set on the related-bundle callback itself, before Engine.Quit.
@@ -975,8 +973,8 @@ namespace SecurityManager.MBA
                 { return MessageBox.Show(mainWindow,
                     message.ToString(),
                     Resources.FilesInUseTitle,
-                      (MessageBoxButton)MessageBoxButtons.OKCancel,
-                      (MessageBoxImage)MessageBoxIcon.Warning); })
+                      MessageBoxButton.OKCancel,
+                      MessageBoxImage.Warning); })
                 != MessageBoxResult.OK)
                 {
                     args.Result = Result.Cancel;
@@ -1021,8 +1019,8 @@ namespace SecurityManager.MBA
                         Engine.Log(LogLevel.Verbose, "Showing reboot warning...");
                         mainWindow.Dispatcher.Invoke(() =>
                         { MessageBox.Show(mainWindow, Resources.RebootWarning, Resources.RebootTitle,
-                              (MessageBoxButton)MessageBoxButtons.OK,
-                              (MessageBoxImage)MessageBoxIcon.Exclamation); });
+                              MessageBoxButton.OK,
+                              MessageBoxImage.Exclamation); });
                     }
                 }
                 Engine.Log(LogLevel.Verbose, "Reboot detection complete.");
