@@ -34,8 +34,8 @@ namespace SecurityManager.MBA
         private const string ServerComponentFeatureId = "ServerComponent";
         private MainViewModel _mainVm;
         private Application _application;
-        private string _faultyReleatedBundleId;
-        private bool _faultyReleatedBundleReplanned;
+        private string _faultyRelatedBundleId;
+        private bool _faultyRelatedBundleReplanned;
         private MainWindow mainWindow;
         private FeatureList _features = new FeatureList();
         private bool _clientIsInstalled;
@@ -52,7 +52,7 @@ namespace SecurityManager.MBA
         private bool _moreRecentIsInstalled = false;
         private bool _isComplete;
         public bool Quiet { get; set; }
-        public bool EmdebbedToBrivorio { get; set; }
+        public bool EmbeddedToBrivorio { get; set; }
         private bool _isInProcess;
         private bool _isCancelRequested;
         private bool _isInstalled;
@@ -88,11 +88,11 @@ namespace SecurityManager.MBA
             // A null argument list counts as not embedded. The match is exact and case-sensitive,
             // so "-BRIVORIO" or "/brivorio" are not recognised.
             var cmdParam = Command.GetCommandLineArgs()?.Contains("-brivorio") ?? false;
-            EmdebbedToBrivorio = cmdParam;
+            EmbeddedToBrivorio = cmdParam;
 
-            if (EmdebbedToBrivorio)
+            if (EmbeddedToBrivorio)
             {
-                Engine.Log(LogLevel.Verbose, $"Emdedded state detected: {EmdebbedToBrivorio}");
+                Engine.Log(LogLevel.Verbose, $"Emdedded state detected: {EmbeddedToBrivorio}");
             }
 
             // Must run before planning, because OnPlanMsiFeature looks features up in this list.
@@ -225,11 +225,11 @@ namespace SecurityManager.MBA
         /// While an apply is running, closing only requests a cancel, which OnProgress passes to
         /// the engine. Otherwise the bundle exits right away.
         /// </summary>
-        private void OnUiCloseRequested(CancelEventArgs obj)
+        private void OnUiCloseRequested(CancelEventArgs args)
         {
             if (_isInProcess)
             {
-                obj.Cancel = true;
+                args.Cancel = true;
                 _isCancelRequested = true;
             }
             else
@@ -354,7 +354,7 @@ namespace SecurityManager.MBA
                 // silent run falls through to the silent branch below.
                 if (!oneValueInstalled)
                 {
-                  if (!Quiet || EmdebbedToBrivorio)
+                  if (!Quiet || EmbeddedToBrivorio)
                   {
                     Engine.Log(LogLevel.Verbose, "More than one SM product is installed. Exiting Bootstrap UI.");
                     mainWindow.Dispatcher.Invoke(() =>
@@ -370,7 +370,7 @@ namespace SecurityManager.MBA
                   }
                 }
 
-                if (Quiet || EmdebbedToBrivorio)
+                if (Quiet || EmbeddedToBrivorio)
                 {
                     // Only a quiet run that is not embedded can still reach this point with a
                     // conflict, because the branch above already returned for embedded runs.
@@ -387,7 +387,7 @@ namespace SecurityManager.MBA
             {
                 Engine.Log(LogLevel.Verbose, "More than one SM product is installed. Exiting.");
                 // only show UI if not in passive state (passive state -> emdebbed to brivorio or install request)
-                if (!Quiet || EmdebbedToBrivorio)
+                if (!Quiet || EmbeddedToBrivorio)
                 {
                     mainWindow.Dispatcher.Invoke(() =>
                     {
@@ -623,9 +623,9 @@ namespace SecurityManager.MBA
             }
 
             // hack to update failty bundle
-            if (!_faultyReleatedBundleReplanned && args.Version.Build >= 645 && args.Version.Build < 672)
+            if (!_faultyRelatedBundleReplanned && args.Version.Build >= 645 && args.Version.Build < 672)
             {
-                _faultyReleatedBundleId = args.ProductCode;
+                _faultyRelatedBundleId = args.ProductCode;
             }
 
             var comparisonResult = CurrentVersion.CompareTo(args.Version);
@@ -639,7 +639,7 @@ namespace SecurityManager.MBA
             {
                 _moreRecentIsInstalled = true;
                 // bypass UI if more recent version message note not shown (!Quiet)
-                if (!Quiet || EmdebbedToBrivorio)
+                if (!Quiet || EmbeddedToBrivorio)
                 {
                     MoreRecentDetected(args);
                 }
@@ -662,7 +662,7 @@ namespace SecurityManager.MBA
                   MessageBoxImage.Asterisk);
                 });
             }
-            else if (EmdebbedToBrivorio)
+            else if (EmbeddedToBrivorio)
             {
                 Engine.Log(LogLevel.Verbose, "More recent version BRIVORIO EDGE message is showing...");
                 mainWindow.Dispatcher.Invoke(() =>
@@ -744,14 +744,14 @@ namespace SecurityManager.MBA
         {
             base.OnPlanRelatedBundle(args);
 
-            if (_faultyReleatedBundleId != null)
+            if (_faultyRelatedBundleId != null)
             {
                 try
                 {
                     // Looks only under Wow6432Node, so the bundle must have registered itself as
                     // 32-bit. A missing key throws NullReferenceException, and the handler below
                     // logs it.
-                    using (var key = Registry.LocalMachine.OpenSubKey($"SOFTWARE\\Wow6432Node\\Microsoft\\Windows\\CurrentVersion\\Uninstall\\{_faultyReleatedBundleId}"))
+                    using (var key = Registry.LocalMachine.OpenSubKey($"SOFTWARE\\Wow6432Node\\Microsoft\\Windows\\CurrentVersion\\Uninstall\\{_faultyRelatedBundleId}"))
                     {
                         var bundlePath = (string)key.GetValue("BundleCachePath");
 
@@ -871,11 +871,11 @@ namespace SecurityManager.MBA
             _mainVm.CurrentProgressValue = 100;
             // Clears the id before detecting again, and the second detection does not set it again,
             // so the second plan pass reaches Apply instead of looping.
-            if (_faultyReleatedBundleId != null)
+            if (_faultyRelatedBundleId != null)
             {
                 // the faultry bundle could have leftovers that need to be replanned to open a separate UAC prompt
-                _faultyReleatedBundleId = null;
-                _faultyReleatedBundleReplanned = true;
+                _faultyRelatedBundleId = null;
+                _faultyRelatedBundleReplanned = true;
                 Engine.Detect();
                 return;
             }
@@ -965,7 +965,7 @@ namespace SecurityManager.MBA
             // only if not explicitly passive state show the warning
             // (that is emdbded execution in BRIVORIO. There is no really user
             // to accept the restart state).
-            if (!Quiet || EmdebbedToBrivorio)
+            if (!Quiet || EmbeddedToBrivorio)
             {
                 Engine.Log(LogLevel.Verbose, "Files in use found. Showing warining...");
                 // pop up the warning message
@@ -1001,10 +1001,10 @@ namespace SecurityManager.MBA
                 _mainVm.CurrentStage = MainWindowStage.Finish;
                 // only check for reboot if apply was successful (status >=0)
                 Engine.Log(LogLevel.Verbose, "Detection of reboot starte...");
-                RebootDetector rbd = new RebootDetector((x) => Engine.Log(LogLevel.Verbose, x));
+                RebootDetector rebootDetector = new RebootDetector((x) => Engine.Log(LogLevel.Verbose, x));
                 // Checked only after a successful apply. Quiet runs exit at once with 3010 (reboot
                 // required) and skip the generic Exit below.
-                if (rbd.IsRebootPending())
+                if (rebootDetector.IsRebootPending())
                 {
                     if (Quiet)
                     {
