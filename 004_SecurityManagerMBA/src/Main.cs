@@ -80,15 +80,13 @@ namespace SecurityManager.MBA
             mainModel.Title = Engine.StringVariables["WixBundleName"];
             // The window is created even in quiet runs, because later callbacks marshal message
             // boxes through mainWindow.Dispatcher.
-            var mainWindow = new MainWindow { DataContext = mainModel };
-            this.mainWindow = mainWindow;
+            mainWindow = new MainWindow { DataContext = mainModel };
             _mainVm = mainModel;
             var displayMode = Command.Display;
 
             // A null argument list counts as not embedded. The match is exact and case-sensitive,
             // so "-BRIVORIO" or "/brivorio" are not recognised.
-            var cmdParam = Command.GetCommandLineArgs()?.Contains("-brivorio") ?? false;
-            EmbeddedToBrivorio = cmdParam;
+            EmbeddedToBrivorio = Command.GetCommandLineArgs()?.Contains("-brivorio") ?? false;
 
             if (EmbeddedToBrivorio)
             {
@@ -709,11 +707,11 @@ namespace SecurityManager.MBA
             base.OnDetectRelatedMsiPackage(args);
             // ProductInstallation is built from the related product code. GetFeatureState throws
             // if the feature or product is unknown, and that is logged and ignored.
-            var installedProduct = _installedProduct = new ProductInstallation(args.ProductCode);
+            _installedProduct = new ProductInstallation(args.ProductCode);
 
             try
             {
-                if (installedProduct.GetFeatureState(SecurityClientFeatureName) == Microsoft.Deployment.WindowsInstaller.InstallState.Local)
+                if (_installedProduct.GetFeatureState(SecurityClientFeatureName) == Microsoft.Deployment.WindowsInstaller.InstallState.Local)
                 {
                     _clientIsInstalled = true;
                 }

@@ -67,8 +67,7 @@ namespace SecurityManager.MBA.Models
         /// </summary>
         public Feature GetFeatureById(string id, string packageId)
         {
-            Feature feature = Features.Where(x => x.Id.Equals(id) && x.Package.Equals(packageId)).SingleOrDefault();
-            return feature;
+            return Features.Where(x => x.Id.Equals(id) && x.Package.Equals(packageId)).SingleOrDefault();
         }
 
     }
