@@ -34,23 +34,23 @@ namespace BRIVORIOInstaller
                                       new KeyValuePair<string, string>("SOFTWARE\\Microsoft\\Windows\\CurrentVersion\\WindowsUpdate\\Auto Update\\PostRebootReporting", null),
                                   };
 
-                foreach (var product in subkeys)
+                foreach (var entry in subkeys)
                 {
                     try
                     {
                         // A missing key gives null and the next entry is tried; an access error is
                         // logged and the loop goes on.
-                        using (var subkey = lm.OpenSubKey(product.Key, false))
+                        using (var subkey = lm.OpenSubKey(entry.Key, false))
                         {
                             if (subkey == null)
                                 continue;
                             // For Session Manager entries the key always exists, so only the named
                             // value marks a pending restart.
-                            if (product.Value != null)
+                            if (entry.Value != null)
                             {
-                                if (subkey.GetValue(product.Value) != null)
+                                if (subkey.GetValue(entry.Value) != null)
                                 {
-                                    logAction($"Found reboot sign in {product.Key} {product.Value}");
+                                    logAction($"Found reboot sign in {entry.Key} {entry.Value}");
                                     return true;
                                 }
                             }
@@ -58,7 +58,7 @@ namespace BRIVORIOInstaller
                             {
                                 // For the other entries the key existing at all is the sign,
                                 // whatever it holds.
-                                logAction($"Found reboot sign in {product.Key}");
+                                logAction($"Found reboot sign in {entry.Key}");
                                 return true;
                             }
                         }
@@ -72,11 +72,11 @@ namespace BRIVORIOInstaller
 
                         // This check sits inside the loop, so it runs after every registry entry
                         // whose check did not find a sign, not just once.
-                        using (var sessionManagerKey = lm.OpenSubKey(@"SOFTWARE\Microsoft\Windows\CurrentVersion\WindowsUpdate\Services\Pending", false))
+                        using (var pendingKey = lm.OpenSubKey(@"SOFTWARE\Microsoft\Windows\CurrentVersion\WindowsUpdate\Services\Pending", false))
                         {
                             // Any subkey under the Pending key counts as a pending restart; an
                             // empty key does not.
-                            if (sessionManagerKey != null && sessionManagerKey.GetSubKeyNames().Length > 0)
+                            if (pendingKey != null && pendingKey.GetSubKeyNames().Length > 0)
                                 return true;
                         }
                     }
