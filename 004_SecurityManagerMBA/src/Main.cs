@@ -20,8 +20,6 @@ using SecurityManager.MBA.Models;
 using System.Security.Policy;
 using System.Xml.Linq;
 using System.Security.Principal;
-using MessageBoxButtons = System.Windows.Forms.MessageBoxButtons;
-using MessageBoxIcon = System.Windows.Forms.MessageBoxIcon;
 
 namespace SecurityManager.MBA
 {
@@ -36,8 +34,8 @@ namespace SecurityManager.MBA
         private const string ServerComponentFeatureId = "ServerComponent";
         private MainViewModel _mainVm;
         private Application _application;
-        private string _faultyReleatedBundleId;
-        private bool _faultyReleatedBundleReplanned;
+        private string _faultyRelatedBundleId;
+        private bool _faultyRelatedBundleReplanned;
         private MainWindow mainWindow;
         private FeatureList _features = new FeatureList();
         private bool _clientIsInstalled;
@@ -54,7 +52,7 @@ namespace SecurityManager.MBA
         private bool _moreRecentIsInstalled = false;
         private bool _isComplete;
         public bool Quiet { get; set; }
-        public bool EmdebbedToBrivorio { get; set; }
+        public bool EmbeddedToBrivorio { get; set; }
         private bool _isInProcess;
         private bool _isCancelRequested;
         private bool _isInstalled;
@@ -82,19 +80,17 @@ namespace SecurityManager.MBA
             mainModel.Title = Engine.StringVariables["WixBundleName"];
             // The window is created even in quiet runs, because later callbacks marshal message
             // boxes through mainWindow.Dispatcher.
-            var mainWindow = new MainWindow { DataContext = mainModel };
-            this.mainWindow = mainWindow;
+            mainWindow = new MainWindow { DataContext = mainModel };
             _mainVm = mainModel;
             var displayMode = Command.Display;
 
             // A null argument list counts as not embedded. The match is exact and case-sensitive,
             // so "-BRIVORIO" or "/brivorio" are not recognised.
-            var cmdParam = Command.GetCommandLineArgs()?.Contains("-brivorio") ?? false;
-            EmdebbedToBrivorio = cmdParam;
+            EmbeddedToBrivorio = Command.GetCommandLineArgs()?.Contains("-brivorio") ?? false;
 
-            if (EmdebbedToBrivorio)
+            if (EmbeddedToBrivorio)
             {
-                Engine.Log(LogLevel.Verbose, $"Emdedded state detected: {EmdebbedToBrivorio}");
+                Engine.Log(LogLevel.Verbose, $"Emdedded state detected: {EmbeddedToBrivorio}");
             }
 
             // Must run before planning, because OnPlanMsiFeature looks features up in this list.
@@ -142,8 +138,8 @@ namespace SecurityManager.MBA
                         mainWindow.Dispatcher.Invoke(() =>
                         {
                             MessageBox.Show(mainWindow, Resources.Win10OS, Resources.WarningTitle,
-                            (MessageBoxButton)MessageBoxButtons.OK,
-                            (MessageBoxImage)MessageBoxIcon.Asterisk);
+                            MessageBoxButton.OK,
+                            MessageBoxImage.Asterisk);
                         });
                         break;
                     case "win8":
@@ -151,8 +147,8 @@ namespace SecurityManager.MBA
                         if (mainWindow.Dispatcher.Invoke(() =>
                         {
                             return MessageBox.Show(mainWindow, Resources.Win8OS, Resources.WarningTitle,
-                                    (MessageBoxButton)MessageBoxButtons.OK,
-                                    (MessageBoxImage)MessageBoxIcon.Hand);
+                                    MessageBoxButton.OK,
+                                    MessageBoxImage.Hand);
                         })
                         == MessageBoxResult.OK)
                         {
@@ -167,8 +163,8 @@ namespace SecurityManager.MBA
                         if (mainWindow.Dispatcher.Invoke(() =>
                         {
                             return MessageBox.Show(mainWindow, Resources.Win7OS, Resources.WarningTitle,
-                                    (MessageBoxButton)MessageBoxButtons.OK,
-                                    (MessageBoxImage)MessageBoxIcon.Hand);
+                                    MessageBoxButton.OK,
+                                    MessageBoxImage.Hand);
                         })
                         == MessageBoxResult.OK)
                         {
@@ -181,8 +177,8 @@ namespace SecurityManager.MBA
                         if (mainWindow.Dispatcher.Invoke(() =>
                         {
                             return MessageBox.Show(mainWindow, Resources.InvalidOS, Resources.WarningTitle,
-                                    (MessageBoxButton)MessageBoxButtons.OK,
-                                    (MessageBoxImage)MessageBoxIcon.Hand);
+                                    MessageBoxButton.OK,
+                                    MessageBoxImage.Hand);
                         })
                         == MessageBoxResult.OK)
                         {
@@ -227,11 +223,11 @@ namespace SecurityManager.MBA
         /// While an apply is running, closing only requests a cancel, which OnProgress passes to
         /// the engine. Otherwise the bundle exits right away.
         /// </summary>
-        private void OnUiCloseRequested(CancelEventArgs obj)
+        private void OnUiCloseRequested(CancelEventArgs args)
         {
             if (_isInProcess)
             {
-                obj.Cancel = true;
+                args.Cancel = true;
                 _isCancelRequested = true;
             }
             else
@@ -356,14 +352,14 @@ namespace SecurityManager.MBA
                 // silent run falls through to the silent branch below.
                 if (!oneValueInstalled)
                 {
-                  if (!Quiet || EmdebbedToBrivorio)
+                  if (!Quiet || EmbeddedToBrivorio)
                   {
                     Engine.Log(LogLevel.Verbose, "More than one SM product is installed. Exiting Bootstrap UI.");
                     mainWindow.Dispatcher.Invoke(() =>
                     {
                       MessageBox.Show(mainWindow, Resources.InstalledProductCheck, Resources.WarningTitle,
-                      (MessageBoxButton)MessageBoxButtons.OK,
-                      (MessageBoxImage)MessageBoxIcon.Asterisk);
+                      MessageBoxButton.OK,
+                      MessageBoxImage.Asterisk);
                     });
                     args.Result = Result.Error;
                     Engine.Quit(1603);
@@ -372,7 +368,7 @@ namespace SecurityManager.MBA
                   }
                 }
 
-                if (Quiet || EmdebbedToBrivorio)
+                if (Quiet || EmbeddedToBrivorio)
                 {
                     // Only a quiet run that is not embedded can still reach this point with a
                     // conflict, because the branch above already returned for embedded runs.
@@ -389,13 +385,13 @@ namespace SecurityManager.MBA
             {
                 Engine.Log(LogLevel.Verbose, "More than one SM product is installed. Exiting.");
                 // only show UI if not in passive state (passive state -> emdebbed to brivorio or install request)
-                if (!Quiet || EmdebbedToBrivorio)
+                if (!Quiet || EmbeddedToBrivorio)
                 {
                     mainWindow.Dispatcher.Invoke(() =>
                     {
                       MessageBox.Show(mainWindow, Resources.InstalledProductCheck, Resources.WarningTitle,
-                      (MessageBoxButton)MessageBoxButtons.OK,
-                      (MessageBoxImage)MessageBoxIcon.Asterisk);
+                      MessageBoxButton.OK,
+                      MessageBoxImage.Asterisk);
                     });
                 }
 
@@ -625,9 +621,9 @@ namespace SecurityManager.MBA
             }
 
             // hack to update failty bundle
-            if (!_faultyReleatedBundleReplanned && args.Version.Build >= 645 && args.Version.Build < 672)
+            if (!_faultyRelatedBundleReplanned && args.Version.Build >= 645 && args.Version.Build < 672)
             {
-                _faultyReleatedBundleId = args.ProductCode;
+                _faultyRelatedBundleId = args.ProductCode;
             }
 
             var comparisonResult = CurrentVersion.CompareTo(args.Version);
@@ -641,7 +637,7 @@ namespace SecurityManager.MBA
             {
                 _moreRecentIsInstalled = true;
                 // bypass UI if more recent version message note not shown (!Quiet)
-                if (!Quiet || EmdebbedToBrivorio)
+                if (!Quiet || EmbeddedToBrivorio)
                 {
                     MoreRecentDetected(args);
                 }
@@ -660,18 +656,18 @@ namespace SecurityManager.MBA
                 mainWindow.Dispatcher.Invoke(() =>
                 {
                   MessageBox.Show(mainWindow, Resources.MoreRecentDetected, Resources.WarningTitle,
-                  (MessageBoxButton)MessageBoxButtons.OK,
-                  (MessageBoxImage)MessageBoxIcon.Asterisk);
+                  MessageBoxButton.OK,
+                  MessageBoxImage.Asterisk);
                 });
             }
-            else if (EmdebbedToBrivorio)
+            else if (EmbeddedToBrivorio)
             {
                 Engine.Log(LogLevel.Verbose, "More recent version BRIVORIO EDGE message is showing...");
                 mainWindow.Dispatcher.Invoke(() =>
                 {
                   MessageBox.Show(mainWindow, Resources.MoreRecentDetectedBRIVORIOBundle, Resources.WarningTitle,
-                  (MessageBoxButton)MessageBoxButtons.OK,
-                  (MessageBoxImage)MessageBoxIcon.Asterisk);
+                  MessageBoxButton.OK,
+                  MessageBoxImage.Asterisk);
                 });
             }
             // Cancel is set on the related-bundle callback itself, before Engine.Quit.
@@ -711,11 +707,11 @@ namespace SecurityManager.MBA
             base.OnDetectRelatedMsiPackage(args);
             // ProductInstallation is built from the related product code. GetFeatureState throws
             // if the feature or product is unknown, and that is logged and ignored.
-            var installedProduct = _installedProduct = new ProductInstallation(args.ProductCode);
+            _installedProduct = new ProductInstallation(args.ProductCode);
 
             try
             {
-                if (installedProduct.GetFeatureState(SecurityClientFeatureName) == Microsoft.Deployment.WindowsInstaller.InstallState.Local)
+                if (_installedProduct.GetFeatureState(SecurityClientFeatureName) == Microsoft.Deployment.WindowsInstaller.InstallState.Local)
                 {
                     _clientIsInstalled = true;
                 }
@@ -746,14 +742,14 @@ namespace SecurityManager.MBA
         {
             base.OnPlanRelatedBundle(args);
 
-            if (_faultyReleatedBundleId != null)
+            if (_faultyRelatedBundleId != null)
             {
                 try
                 {
                     // Looks only under Wow6432Node, so the bundle must have registered itself as
                     // 32-bit. A missing key throws NullReferenceException, and the handler below
                     // logs it.
-                    using (var key = Registry.LocalMachine.OpenSubKey($"SOFTWARE\\Wow6432Node\\Microsoft\\Windows\\CurrentVersion\\Uninstall\\{_faultyReleatedBundleId}"))
+                    using (var key = Registry.LocalMachine.OpenSubKey($"SOFTWARE\\Wow6432Node\\Microsoft\\Windows\\CurrentVersion\\Uninstall\\{_faultyRelatedBundleId}"))
                     {
                         var bundlePath = (string)key.GetValue("BundleCachePath");
 
@@ -873,11 +869,11 @@ namespace SecurityManager.MBA
             _mainVm.CurrentProgressValue = 100;
             // Clears the id before detecting again, and the second detection does not set it again,
             // so the second plan pass reaches Apply instead of looping.
-            if (_faultyReleatedBundleId != null)
+            if (_faultyRelatedBundleId != null)
             {
                 // the faultry bundle could have leftovers that need to be replanned to open a separate UAC prompt
-                _faultyReleatedBundleId = null;
-                _faultyReleatedBundleReplanned = true;
+                _faultyRelatedBundleId = null;
+                _faultyRelatedBundleReplanned = true;
                 Engine.Detect();
                 return;
             }
@@ -967,7 +963,7 @@ namespace SecurityManager.MBA
             // only if not explicitly passive state show the warning
             // (that is emdbded execution in BRIVORIO. There is no really user
             // to accept the restart state).
-            if (!Quiet || EmdebbedToBrivorio)
+            if (!Quiet || EmbeddedToBrivorio)
             {
                 Engine.Log(LogLevel.Verbose, "Files in use found. Showing warining...");
                 // pop up the warning message
@@ -975,8 +971,8 @@ namespace SecurityManager.MBA
                 { return MessageBox.Show(mainWindow,
                     message.ToString(),
                     Resources.FilesInUseTitle,
-                      (MessageBoxButton)MessageBoxButtons.OKCancel,
-                      (MessageBoxImage)MessageBoxIcon.Warning); })
+                      MessageBoxButton.OKCancel,
+                      MessageBoxImage.Warning); })
                 != MessageBoxResult.OK)
                 {
                     args.Result = Result.Cancel;
@@ -1003,10 +999,10 @@ namespace SecurityManager.MBA
                 _mainVm.CurrentStage = MainWindowStage.Finish;
                 // only check for reboot if apply was successful (status >=0)
                 Engine.Log(LogLevel.Verbose, "Detection of reboot starte...");
-                RebootDetector rbd = new RebootDetector((x) => Engine.Log(LogLevel.Verbose, x));
+                RebootDetector rebootDetector = new RebootDetector((x) => Engine.Log(LogLevel.Verbose, x));
                 // Checked only after a successful apply. Quiet runs exit at once with 3010 (reboot
                 // required) and skip the generic Exit below.
-                if (rbd.IsRebootPending())
+                if (rebootDetector.IsRebootPending())
                 {
                     if (Quiet)
                     {
@@ -1021,8 +1017,8 @@ namespace SecurityManager.MBA
                         Engine.Log(LogLevel.Verbose, "Showing reboot warning...");
                         mainWindow.Dispatcher.Invoke(() =>
                         { MessageBox.Show(mainWindow, Resources.RebootWarning, Resources.RebootTitle,
-                              (MessageBoxButton)MessageBoxButtons.OK,
-                              (MessageBoxImage)MessageBoxIcon.Exclamation); });
+                              MessageBoxButton.OK,
+                              MessageBoxImage.Exclamation); });
                     }
                 }
                 Engine.Log(LogLevel.Verbose, "Reboot detection complete.");
