@@ -118,11 +118,11 @@ Public Class AddWizard
 
                         ' Called on every visit, even though the control itself is reused.
                         m_Wiz_EnterSNCustomerCode.Initialize(m_Config)
-                        m_CurrentWizControl = DirectCast(m_Wiz_EnterSNCustomerCode, Wiz_BaseControl)    'Keep this variable to control events 
+                        m_CurrentWizControl = m_Wiz_EnterSNCustomerCode    'Keep this variable to control events 
                         m_Wiz_EnterSNCustomerCode.WebActivation = m_WebActivation      'a pointer was passed into the control
 
                         'Add control to panel
-                        Me.Panel1.Controls.Add(DirectCast(m_Wiz_EnterSNCustomerCode, Control))
+                        Me.Panel1.Controls.Add(m_Wiz_EnterSNCustomerCode)
                         m_Wiz_EnterSNCustomerCode.Dock = DockStyle.Fill   'dock the form
 
 

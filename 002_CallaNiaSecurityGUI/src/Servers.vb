@@ -224,7 +224,7 @@ Friend Class Servers
         Dim licCollection As List(Of License)
         ' Hashtable key order is not insertion order, so types are visited in no fixed order.
         For Each key As String In licenseTypes.Keys
-            sLicTyp = CStr(key)
+            sLicTyp = key
             licCollection = New List(Of License)
             Dim sOrigLicTyp As String
             For Each oLic As License In Licenses

@@ -76,7 +76,7 @@ Public Class Wiz_AddServer
             TreeView1.Nodes.Add(InitializingnodeList)
             ' Painting stays suspended until the Finally, which always resumes it, even when
             ' listing fails.
-            WinApi.SuspendPainting(CType(TreeView1, Control))
+            WinApi.SuspendPainting(TreeView1)
             Dim domain As String = Environment.UserDomainName
             TreeView1.Nodes.Clear()
             Dim nodeList As New TreeNode
@@ -115,7 +115,7 @@ Public Class Wiz_AddServer
             Utilities.ShowError(My.Resources.ErrorInitializingServers)
         Finally
             TreeView1.Text = ""
-            WinApi.ResumePainting(CType(TreeView1, Control))
+            WinApi.ResumePainting(TreeView1)
         End Try
     End Sub
 
