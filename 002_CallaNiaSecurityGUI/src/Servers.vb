@@ -136,26 +136,26 @@ Friend Class Servers
                 If (m_CancelRefresh) Then Return
 
                 Dim dpServer As Server
-                Dim islocalClientConfig As New SServerConfigData
+                Dim serverConfigCopy As New SServerConfigData
                 Me.Parent.PostFeedback(My.Resources.Resources.InitializingServer & " " & serverConfig.Name)
-                islocalClientConfig.Port = serverConfig.Port
-                islocalClientConfig.Name = serverConfig.Name
-                islocalClientConfig.Address = serverConfig.Address
-                islocalClientConfig.Inactive = serverConfig.Inactive
+                serverConfigCopy.Port = serverConfig.Port
+                serverConfigCopy.Name = serverConfig.Name
+                serverConfigCopy.Address = serverConfig.Address
+                serverConfigCopy.Inactive = serverConfig.Inactive
                 Dim bLocalHost As Boolean = False
                 ' The name is compared case-insensitively and the address is not considered. Both
                 ' localhost classes get the ServerLocalHost type, so the stored Inactive flag
                 ' applies.
                 If LCase(serverConfig.Name).Equals("localhost") Then
                     If Me.Parent.IsServer Then
-                        dpServer = New ServerLocalHost(islocalClientConfig, Me.Parent.oSecConfigMgr, Server.eServerType.ServerLocalHost)
+                        dpServer = New ServerLocalHost(serverConfigCopy, Me.Parent.oSecConfigMgr, Server.eServerType.ServerLocalHost)
                         bLocalHost = True
                     Else
-                        dpServer = New ServerLocalHostClient(islocalClientConfig, Me.Parent.oSecConfigMgr, Server.eServerType.ServerLocalHost)
+                        dpServer = New ServerLocalHostClient(serverConfigCopy, Me.Parent.oSecConfigMgr, Server.eServerType.ServerLocalHost)
                         bLocalHost = True
                     End If
                 Else
-                    dpServer = New ServerServer(islocalClientConfig, Me.Parent.oSecConfigMgr, Server.eServerType.Server)
+                    dpServer = New ServerServer(serverConfigCopy, Me.Parent.oSecConfigMgr, Server.eServerType.Server)
                     bLocalHost = False
                 End If
 

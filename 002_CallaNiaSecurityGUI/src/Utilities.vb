@@ -85,10 +85,10 @@ Friend Class Utilities
     ''' </summary>
     Friend Shared Function DictionaryFilePath(ByVal OEMId As Integer, ByVal ProductType As Integer) As String
 
-        Dim sd As String = CallaNia.SecurityGUI.IxriRia.Registry.GetRegValue(CallaNia.SecurityGUI.IxriRia.Registry.RootNode.LocalMachine, "SOFTWARE\CallaNia\LicenseManager\Common", "InstallPath", "")
+        Dim installPath As String = CallaNia.SecurityGUI.IxriRia.Registry.GetRegValue(CallaNia.SecurityGUI.IxriRia.Registry.RootNode.LocalMachine, "SOFTWARE\CallaNia\LicenseManager\Common", "InstallPath", "")
 
 
-        Dim s As String = sd & "\OEM\" & CStr(OEMId) & "-" & CStr(ProductType) & ".txt"
+        Dim s As String = installPath & "\OEM\" & CStr(OEMId) & "-" & CStr(ProductType) & ".txt"
 
         Return s
 

@@ -82,21 +82,21 @@ Friend Class WebActivation
     ''' </summary>
     Public Sub GetMachineIds(ByRef MacId As String, ByRef MachineId As String)
 
-        Dim _Lockmgr As SecInterfaces.IDrarimexSecActivationMgr
-        _Lockmgr = m_config.oSecSystem.GetActivationManager
-        Dim ci As System.Collections.IList
-        ci = _Lockmgr.GetLockData
+        Dim activationMgr As SecInterfaces.IDrarimexSecActivationMgr
+        activationMgr = m_config.oSecSystem.GetActivationManager
+        Dim lockDataList As System.Collections.IList
+        lockDataList = activationMgr.GetLockData
 
-        For Each c As SecInterfaces.SLockData In ci
+        For Each lockData As SecInterfaces.SLockData In lockDataList
 
-            Select Case c.Type
+            Select Case lockData.Type
 
                 Case SecInterfaces.EDrarimexLockType.LockType4  ' mac id 
-                    MacId = c.Code
+                    MacId = lockData.Code
 
 
                 Case SecInterfaces.EDrarimexLockType.LockType12 ' machine uid
-                    MachineId = c.Code
+                    MachineId = lockData.Code
 
             End Select
 

@@ -72,8 +72,8 @@ Public Class Wiz_AddServer
 
     Private Sub RefreshTree()
         Try
-            Dim InitializingnodeList As New TreeNode(My.Resources.InitializingServer)
-            TreeView1.Nodes.Add(InitializingnodeList)
+            Dim initializingNode As New TreeNode(My.Resources.InitializingServer)
+            TreeView1.Nodes.Add(initializingNode)
             ' Painting stays suspended until the Finally, which always resumes it, even when
             ' listing fails.
             WinApi.SuspendPainting(TreeView1)
@@ -119,7 +119,7 @@ Public Class Wiz_AddServer
         End Try
     End Sub
 
-    Private Function CanProceeed() As Boolean
+    Private Function CanProceed() As Boolean
         If TextBoxPort.Text = "" OrElse TextBoxServer.Text = "" Then
             Return False
         End If
@@ -135,12 +135,12 @@ Public Class Wiz_AddServer
     End Sub
 
     Private Sub m_timer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_timer.Tick
-        FireSetNextButtonStatus(CanProceeed())
+        FireSetNextButtonStatus(CanProceed())
     End Sub
 
     Private Sub TextBoxServer_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxServer.KeyDown
         If e.KeyCode = System.Windows.Forms.Keys.Return OrElse e.KeyCode = Keys.Return Then
-            If CanProceeed() Then
+            If CanProceed() Then
                 ' Takes the same path as Next: adds the server and raises OnFinish; the result is
                 ' discarded.
                 Me.CanPerformNextStep()

@@ -192,18 +192,17 @@ Friend Class cRegistry
             End If
             If RetVal.GetType.Equals(GetType(System.String)) Then
                 Try
-                    Dim c As System.Drawing.Color
                     Dim sEntry As String
-                    Dim A As Integer
-                    Dim R As Integer
-                    Dim G As Integer
-                    Dim B As Integer
+                    Dim Red As Integer
+                    Dim Green As Integer
+                    Dim Blue As Integer
+                    Dim Alpha As Integer
 
                     sEntry = CStr(RetVal)
-                    A = 0
-                    R = 0
-                    G = 0
-                    B = 0
+                    Red = 0
+                    Green = 0
+                    Blue = 0
+                    Alpha = 0
 
                     ' Strings are in SetRegValue's "R,G,B,A" order. With fewer than four parts the
                     ' missing ones stay 0.
@@ -212,21 +211,18 @@ Friend Class cRegistry
 
                         Parts = Split(sEntry, ",")
                         Try
-                            A = CInt(Parts(0))
-                            R = CInt(Parts(1))
-                            G = CInt(Parts(2))
-                            B = CInt(Parts(3))
+                            Red = CInt(Parts(0))
+                            Green = CInt(Parts(1))
+                            Blue = CInt(Parts(2))
+                            Alpha = CInt(Parts(3))
                         Catch ex As Exception
                         End Try
                         ' "0,0,0,0" maps back to Color.Empty, which SetRegValue never writes.
-                        If A = 0 And R = 0 And G = 0 And B = 0 Then
+                        If Red = 0 And Green = 0 And Blue = 0 And Alpha = 0 Then
                             RetVal = Drawing.Color.Empty
                         Else
-                            ' The local names are shifted by one place: A holds red, R green, G
-                            ' blue and B alpha. Example: "255,128,0,200" gives alpha 200, red 255,
-                            ' green 128, blue 0.
-                            c = Drawing.Color.FromArgb(B, A, R, G)
-                            RetVal = c
+                            ' Example: "255,128,0,200" gives alpha 200, red 255, green 128, blue 0.
+                            RetVal = Drawing.Color.FromArgb(Alpha, Red, Green, Blue)
                         End If
                     End If
                 Catch ex As Exception

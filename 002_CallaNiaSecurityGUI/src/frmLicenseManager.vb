@@ -84,9 +84,9 @@ Friend Class frmLicenseManager
         ' suffix.
         If WinApi.IsPlatformX64 Then
             Try
-                Dim bIs64BitAssembly As Boolean = True
-                WinApi.IsWow64Process(Process.GetCurrentProcess.Handle, bIs64BitAssembly)
-                If bIs64BitAssembly = False Then
+                Dim isWow64 As Boolean = True
+                WinApi.IsWow64Process(Process.GetCurrentProcess.Handle, isWow64)
+                If isWow64 = False Then
                     Me.Text = Me.Text & " (X64)"
                 End If
             Catch ex As Exception

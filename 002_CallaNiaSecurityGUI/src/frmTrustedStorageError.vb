@@ -31,9 +31,9 @@ Public Class frmTrustedStorageError
     ''' </summary>
     Private Function IsMori() As Boolean
         Dim r As New cRegistry
-        Dim o As String
-        o = r.GetRegValue(cRegistry.RootNode.LocalMachine, "SOFTWARE\CallaNia\LicenseManager\Common", "OptionalDataPath", "")
-        If o = "" Then
+        Dim optionalDataPath As String
+        optionalDataPath = r.GetRegValue(cRegistry.RootNode.LocalMachine, "SOFTWARE\CallaNia\LicenseManager\Common", "OptionalDataPath", "")
+        If optionalDataPath = "" Then
             Return False
         Else
             Return True
