@@ -62,7 +62,6 @@ Friend Class Server
             Return m_active
         End Get
         Set(ByVal Value As Boolean)
-            Dim oldValue As Boolean = Value
             ' The member is set before Save because Save reads it through oSServerConfigData. If
             ' saving fails, the member still holds the new value.
             m_active = Value
@@ -91,7 +90,6 @@ Friend Class Server
             Return m_Address
         End Get
         Set(ByVal Value As String)
-            Dim oldValue As String = Value
             m_Address = Value
             ' _ServerConfigData still holds the last saved values, so the entry removed is the one
             ' under the old address. Save then adds the new entry, and UpdateLocalConfig refreshes
@@ -117,7 +115,6 @@ Friend Class Server
             ' The restart notice is shown before saving, so it appears even when the save then
             ' fails.
             Utilities.ShowInformation(My.Resources.Resources.YouMustRestartServerForPortChangeToTakeAffect)
-            Dim oldValue As Integer = Value
             m_Port = Value
 
             Try
@@ -138,7 +135,6 @@ Friend Class Server
         End Get
         Set(ByVal Value As String)
             Utilities.ShowInformation(My.Resources.Resources.YouMustRestartServerForSpecificIPAddressChangeToTakeAffect)
-            Dim oldValue As String = Value
             m_specificIpAddress = Value
             Try
                 Save()
@@ -157,7 +153,6 @@ Friend Class Server
             Return m_Name
         End Get
         Set(ByVal Value As String)
-            Dim oldValue As String = Value
             m_Name = Value
             Try
                 ' Same order as Address: remove the entry under the old name, then save under the

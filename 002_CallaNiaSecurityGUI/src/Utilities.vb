@@ -88,9 +88,7 @@ Friend Class Utilities
         Dim installPath As String = CallaNia.SecurityGUI.IxriRia.Registry.GetRegValue(CallaNia.SecurityGUI.IxriRia.Registry.RootNode.LocalMachine, "SOFTWARE\CallaNia\LicenseManager\Common", "InstallPath", "")
 
 
-        Dim s As String = installPath & "\OEM\" & CStr(OEMId) & "-" & CStr(ProductType) & ".txt"
-
-        Return s
+        Return installPath & "\OEM\" & CStr(OEMId) & "-" & CStr(ProductType) & ".txt"
 
     End Function
 
@@ -416,7 +414,7 @@ Friend Class Utilities
         ' does not mean the service will answer.
         Dim result As Boolean
         Try
-            Dim he As System.Net.IPHostEntry = System.Net.Dns.GetHostEntry(New System.Uri(My.Settings.WebClientUrl).Host)
+            System.Net.Dns.GetHostEntry(New System.Uri(My.Settings.WebClientUrl).Host)
             result = True
 
         Catch ex As Exception

@@ -1602,9 +1602,7 @@ Friend Class frmLicenseManager
     Friend Function GetSelectedLicense() As License
         If SelectedNode() Is Nothing Then Return Nothing
         If SelectedNode.Tag Is Nothing Then Return Nothing
-        Dim selLicense As License = Nothing
-        selLicense = TryCast(SelectedNode.Tag, License)
-        Return selLicense
+        Return TryCast(SelectedNode.Tag, License)
 
     End Function
 
