@@ -57,8 +57,8 @@ Friend Class frmBrowseNetwork
             Dim lstMachineMember As String
             ' A failed lookup is ignored, and the tree keeps only the domain node.
             Try
-                Dim nm As New NetworkManagement(computerDomain)
-                lstMachines = nm.GetMachines(Environment.UserDomainName, NetworkManagement.ServerType.SERVER)
+                Dim netManage As New NetworkManagement(computerDomain)
+                lstMachines = netManage.GetMachines(Environment.UserDomainName, NetworkManagement.ServerType.SERVER)
             Catch ex As Exception
             End Try
 

@@ -25,17 +25,17 @@ Friend MustInherit Class LocalizedEnumConverter
         m_EnumValues = New Generic.List(Of EnumItem)
 
         ' Get numeric values from base type
-        Dim intItf As Integer
+        Dim intValue As Integer
 
         ' Each value is converted to Integer, so underlying values must fit in Integer.
-        For Each intItf In [System].Enum.GetValues(BaseType)
-            m_Values.Add(intItf)
+        For Each intValue In [System].Enum.GetValues(BaseType)
+            m_Values.Add(intValue)
 
             ' Create EnumItem name
-            Dim strEnumName As String = LCase("Enum_" & BaseType.Name & "_" & System.Enum.GetName(BaseType, intItf))
+            Dim strEnumName As String = LCase("Enum_" & BaseType.Name & "_" & System.Enum.GetName(BaseType, intValue))
 
             ' Create an enum item, and get the localised enum name from the resource file into the item
-            Dim eni As EnumItem = New EnumItem(My.Resources.ResourceManager.GetString(strEnumName), intItf)
+            Dim eni As EnumItem = New EnumItem(My.Resources.ResourceManager.GetString(strEnumName), intValue)
 
             m_EnumValues.Add(eni)
         Next
